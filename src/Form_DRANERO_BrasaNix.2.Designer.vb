@@ -1,0 +1,60 @@
+Partial Class Form_DRANERO_BrasaNix
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents AfficherBlocToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SupprimerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog_Excel As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents SaveFileDialog_Excel As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents SaveFileDialog_DWG As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ToolStripDropDownButton1 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_NOMENCLATURE_INSERER As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_inserer_legende As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton_mise_a_jour As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ContextMenuStrip_Attriuts As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem_afficher_bloc_attributs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_ATTRIBUTS_supprimer_liste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip_carnet_de_cables As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem_CARNET_CABLES_Afficher_bloc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_CARNET_CABLES_Supprimer_liste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImporterValeursToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImporterValeursTypeDeCâbleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImporterValeursDescriptionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem_mise_ajour_nomenclature As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton11 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents NomenclatureToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator29 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AideToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton9 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_BARRE_DE_TACHE_Nomenclature As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LangueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton13 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_Afficher_images As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_MAJ_IMAGES As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator38 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SaveFileDialog_Excel_XLSX As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OpenFileDialog_Excel_XLSX As System.Windows.Forms.OpenFileDialog
+    Public WithEvents ToolStripProgressBar_DWG As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents TabPage_Aide_Licence As System.Windows.Forms.TabPage
+    Friend WithEvents Label_mon_compte As System.Windows.Forms.Label
+    Friend WithEvents LinkLabel_Creation_compte_utilisateur As System.Windows.Forms.LinkLabel
+    Friend WithEvents TextBox_Email As System.Windows.Forms.TextBox
+    Friend WithEvents Label_Texte_Mail As System.Windows.Forms.Label
+    Friend WithEvents TextBox_Key As System.Windows.Forms.TextBox
+    Friend WithEvents Label_Clé_logiciel As System.Windows.Forms.Label
+    Friend WithEvents Label_version_logiciel As System.Windows.Forms.Label
+    Friend WithEvents Label_Connexion_Logiciel As System.Windows.Forms.Label
+    Friend WithEvents Button_copier As System.Windows.Forms.Button
+    Friend WithEvents Button_Connexion As System.Windows.Forms.Button
+    Friend WithEvents AideToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LicenceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopierToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CollerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator39 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator40 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CopierToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CollerToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+
+End Class

@@ -1,0 +1,53 @@
+Partial Class Form_DRANERO_BrasaNix
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DWGToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DWGToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DWGToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabel_En_cours As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripMenuItem_importer_seuelement_bloc_visible As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataGridViewImageColumn1 As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents ToolStripButton_close_dwg As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripDropDownButton5 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_Mise_a_jour As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Timer_USB As System.Windows.Forms.Timer
+    Friend WithEvents ToolStripMenuItem_NOVA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CheckedListBox_Save_Layer_Freez As System.Windows.Forms.CheckedListBox
+    Friend WithEvents CheckedListBox_save_layer_ON_OFF As System.Windows.Forms.CheckedListBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButton4 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_bloc_sur_calque_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_Couleur_texte As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_sup_solid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_bloc_couleur_du_bloc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator28 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem_bloc_verifier_superosition As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EffacerCalqueDRANEROBrasaNixVérificationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator27 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator32 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton_Visibilité_calques As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator44 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton_open_dwg As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_OPEN_XREF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_Afficher_DESSIN As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegenALLToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RéouvrirLeFichierSansLesXREFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_Couleur_Cote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton7 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_Ajouter_une_colonne As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label_affichage_desactivé As System.Windows.Forms.Label
+    Friend WithEvents ToolStripMenuItem_ajouter_etude_elec As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Label500 As System.Windows.Forms.Label
+    Friend WithEvents Label80 As System.Windows.Forms.Label
+    Friend WithEvents Label70 As System.Windows.Forms.Label
+    Friend WithEvents Column_Nom_Bloc As DataGridViewTextBoxColumn
+End Class
