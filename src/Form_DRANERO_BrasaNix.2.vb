@@ -37,7 +37,7 @@ Partial Public Class Form_DRANERO_BrasaNix
     Dim bool_verif_time As Boolean = False ' Utiliser pour tempo avant demarrage 
 
     'Verif USB
-    Dim bool_KEY_USB As Boolean = False
+    Friend bool_KEY_USB As Boolean = False
 
     'Insertion 
     Dim Bool_Insertion As Boolean = False

@@ -1,15 +1,6 @@
 Partial Public Class Form_DRANERO_BrasaNix
     Inherits System.Windows.Forms.Form
 
-    Enum Mode
-        Quiescent
-        Selection
-        DragDrop
-        ZoomWindow
-        Zoom
-        Orbit
-        Dolly
-    End Enum
 End Class
 
 ''' <summary>
