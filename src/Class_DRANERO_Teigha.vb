@@ -574,10 +574,10 @@ Public Class Class_DRANERO_Teigha
                                             Dim Handle_bloc_Str As String = dbObj.Handle.ToString
                                             If Handle_bloc_Str = str_handle_Bloc Then
                                                 Using BlockRef As BlockReference = dbObj
-                                                    Boundig_bloc_Handle(0) = BlockRef.GeometricExtents.MinPoint.X
-                                                    Boundig_bloc_Handle(1) = BlockRef.GeometricExtents.MinPoint.Y
-                                                    Boundig_bloc_Handle(2) = BlockRef.GeometricExtents.MaxPoint.X
-                                                    Boundig_bloc_Handle(3) = BlockRef.GeometricExtents.MaxPoint.Y
+                                                    Boundig_bloc_Handle.SetValue(BlockRef.GeometricExtents.MinPoint.X, 0)
+                                                    Boundig_bloc_Handle.SetValue(BlockRef.GeometricExtents.MinPoint.Y, 1)
+                                                    Boundig_bloc_Handle.SetValue(BlockRef.GeometricExtents.MaxPoint.X, 2)
+                                                    Boundig_bloc_Handle.SetValue(BlockRef.GeometricExtents.MaxPoint.Y, 3)
                                                     ' Exit Function still runs the Using and Finally
                                                     ' disposals on the way out.
                                                     Exit Function

@@ -443,7 +443,7 @@ Partial Public Class Form_DRANERO_BrasaNix
     ''' Runs only with a drawing open, and only while the NOVA naming option is off; otherwise a
     ''' message explains why.
     ''' </summary>
-    Private Sub ToolStripMenuItem_Mise_a_jour_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_Mise_a_jour.Click
+    Private Sub ToolStripMenuItem_Mise_a_jour_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_Mise_a_jour.Click, ToolStripButton_mise_a_jour.Click
         If Bool_Open_dwg = True Then
             If ToolStripMenuItem_NOVA.Checked = False Then
 
