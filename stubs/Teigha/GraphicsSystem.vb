@@ -125,7 +125,7 @@ Namespace Teigha.GraphicsSystem
             h.SpaceId = GsRender.ActiveSpace(ctx.Database)
             Dim v As New View(h)
             Dim mn, mx As Geometry.Point3d
-            If GsRender.SpaceExtents(h, mn, mx) Then v.ZoomTo(mn, mx)
+            If Not GsRender.LoadView(v) AndAlso GsRender.SpaceExtents(h, mn, mx) Then v.ZoomTo(mn, mx)
             h.Views.Add(v)
             Return h
         End Function

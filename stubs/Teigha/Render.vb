@@ -124,7 +124,35 @@ Namespace Teigha.GraphicsSystem
             End Using
         End Sub
 
+        ' The view kept with the drawing: the model view record, or the current viewport of a layout.
+        Private Function ViewObject(db As DatabaseServices.Database, spaceId As DatabaseServices.ObjectId) As DatabaseServices.DBObject
+            If db.TileMode Then Return db.CurrentViewportTableRecordId.GetObject(DatabaseServices.OpenMode.ForRead)
+            Dim btr = CType(spaceId.GetObject(DatabaseServices.OpenMode.ForRead), DatabaseServices.BlockTableRecord)
+            Return CType(btr.LayoutId.GetObject(DatabaseServices.OpenMode.ForRead), DatabaseServices.Layout).CurrentViewportId.GetObject(DatabaseServices.OpenMode.ForRead)
+        End Function
+
+        Friend Function LoadView(v As View) As Boolean
+            Dim o = ViewObject(v.Device.Db, v.Device.SpaceId)
+            If TypeOf o Is DatabaseServices.ViewportTableRecord Then
+                Dim r = CType(o, DatabaseServices.ViewportTableRecord)
+                If r.Height <= 0 Then Return False
+                v.Cx = r.CenterPoint.X : v.Cy = r.CenterPoint.Y : v.Fh = r.Height : v.Fw = If(r.Width > 0, r.Width, r.Height)
+            Else
+                Dim p = CType(o, DatabaseServices.Viewport)
+                If p.ViewHeight <= 0 Then Return False
+                v.Cx = p.ViewCenter.X : v.Cy = p.ViewCenter.Y : v.Fh = p.ViewHeight : v.Fw = If(p.Height > 0, p.ViewHeight * p.Width / p.Height, p.ViewHeight)
+            End If
+            Return True
+        End Function
+
         Friend Sub StoreView(o As DatabaseServices.DBObject, v As View)
+            If TypeOf o Is DatabaseServices.ViewportTableRecord Then
+                Dim r = CType(o, DatabaseServices.ViewportTableRecord)
+                r.CenterPoint = New Geometry.Point2d(v.Cx, v.Cy) : r.Height = v.Fh : r.Width = v.Fw
+            ElseIf TypeOf o Is DatabaseServices.Viewport Then
+                Dim p = CType(o, DatabaseServices.Viewport)
+                p.ViewCenter = New Geometry.Point2d(v.Cx, v.Cy) : p.ViewHeight = v.Fh : p.Width = v.Fw : p.Height = v.Fh
+            End If
         End Sub
     End Module
 End Namespace
