@@ -499,7 +499,7 @@ Public Class Class_DRANERO_Excel
             ' The temporary file is named after the block. Two rows with the same block name reuse
             ' one path, which works only because each file is deleted before the next row.
             Dim chemin_Image_exportation As String = System.IO.Path.GetDirectoryName(SaveFileDialog_Excel.FileName) + "\Temp_DRANERO\" & DataGridView_Nomenclature.Item("Column_Nom_Bloc", Increment_ligne).Value & ".jpg"
-            Dim bmp_DataGridView As Bitmap = DirectCast(DataGridView_Nomenclature.Item("Column_Image", Increment_ligne).Value, Bitmap)
+            Dim bmp_DataGridView As Bitmap = DirectCast(DataGridView_Nomenclature.Item("Column_IMAGE", Increment_ligne).Value, Bitmap)
             bmp_DataGridView.Save(chemin_Image_exportation, System.Drawing.Imaging.ImageFormat.Jpeg)
 
             If System.IO.File.Exists(chemin_Image_exportation) Then
@@ -511,7 +511,7 @@ Public Class Class_DRANERO_Excel
 
             oSheet.Cells(11 + Increment_ligne, 1).Value = DataGridView_Nomenclature.Item("Column_Nom_Bloc", Increment_ligne).Value
             oSheet.Cells(11 + Increment_ligne, 2).Value = DataGridView_Nomenclature.Item("Column_Nomenclature_Description_Visible", Increment_ligne).Value
-            oSheet.Cells(11 + Increment_ligne, 3).Value = DataGridView_Nomenclature.Item("FABRICANT", Increment_ligne).Value
+            oSheet.Cells(11 + Increment_ligne, 3).Value = DataGridView_Nomenclature.Item("Fabricant", Increment_ligne).Value
             oSheet.Cells(11 + Increment_ligne, 4).Value = DataGridView_Nomenclature.Item("REFERENCE", Increment_ligne).Value
             oSheet.Cells(11 + Increment_ligne, 5).Value = DataGridView_Nomenclature.Item("Column_Quantité", Increment_ligne).Value
 
@@ -559,7 +559,7 @@ Public Class Class_DRANERO_Excel
             Form_DRANERO_BrasaNix.Progress_Bar_UP()
             oSheet.Cells(11 + Increment_ligne, 1).Value = DataGridView_Nomenclature.Item("Column_Nom_Bloc", Increment_ligne).Value
             oSheet.Cells(11 + Increment_ligne, 2).Value = DataGridView_Nomenclature.Item("Column_Nomenclature_Description_Visible", Increment_ligne).Value
-            oSheet.Cells(11 + Increment_ligne, 3).Value = DataGridView_Nomenclature.Item("FABRICANT", Increment_ligne).Value
+            oSheet.Cells(11 + Increment_ligne, 3).Value = DataGridView_Nomenclature.Item("Fabricant", Increment_ligne).Value
             oSheet.Cells(11 + Increment_ligne, 4).Value = DataGridView_Nomenclature.Item("REFERENCE", Increment_ligne).Value
             oSheet.Cells(11 + Increment_ligne, 5).Value = DataGridView_Nomenclature.Item("Column_Quantité", Increment_ligne).Value
         Next

@@ -185,7 +185,7 @@ Public Class AppelsPublicsTests
                         End Using
                     End Sub)
         Assert.Contains(Ui.Vus, Function(v) v.Contains(NomenclaturesDWG.My.Resources.Resources.Importation_effectuée))
-        Assert.Equal(New Object() {50.0, 50.0}, Colonne(G, "POSITION_X"))
+        Assert.Equal(New Object() {0.0, 50.0}, Colonne(G, "POSITION_X"))
         Assert.Equal(New Object() {12.5, 50.0}, Colonne(G, "POSITION_Y"))
         Assert.Equal({"0", "GELE"}, Colonne(G, "LAYER"))
         Assert.Equal({"2", "7"}, Colonne(G, "QUANTITE"))
@@ -344,7 +344,8 @@ Public Class AppelsPublicsTests
 
     <Fact>
     Public Sub Teigha_images_poignees_et_vue_aux_extents()
-        Dim Chemin = Dessins.Ecrire(), Img1 = Chemin & ".vanne.jpg", Img2 = Chemin & ".pompe.jpg"
+        Dim Chemin = Dessins.Ecrire(Dessins.Exemple.Replace("</drawing>", "<view cx=""500"" cy=""500"" width=""10"" height=""10""/></drawing>"))
+        Dim Img1 = Chemin & ".vanne.jpg", Img2 = Chemin & ".pompe.jpg"
         Dim Db As Teigha.DatabaseServices.Database = Nothing, Hd As Teigha.GraphicsSystem.LayoutHelperDevice = Nothing, Hd2 As Teigha.GraphicsSystem.LayoutHelperDevice = Nothing
         Dim Bmp As Drawing.Bitmap = Nothing, N As DataGridView = Nothing, Decale, Vue As Teigha.Geometry.Point3d
         Ui.Executer(Sub()

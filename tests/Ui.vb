@@ -87,6 +87,8 @@ Public Module Ui
     Private Attente As Form, Depuis As Date
 
     Private Sub Surveiller(sender As Object, e As EventArgs)
+        ' Mono shows a file dialog again in the same window: once hidden, it may be answered anew.
+        Repondus.RemoveAll(Function(f) Not f.Visible)
         Dim Ouvert As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Repondus.Contains(f))
         If Ouvert Is Nothing Then Return
         Dim Reponse As Action(Of Form) = Nothing
