@@ -498,7 +498,7 @@ Public Class Class_DRANERO_Excel
             oSheet.Rows.Item(11 + Increment_ligne).RowHeight = 100
             ' The temporary file is named after the block. Two rows with the same block name reuse
             ' one path, which works only because each file is deleted before the next row.
-            Dim chemin_Image_exportation As String = System.IO.Path.GetDirectoryName(SaveFileDialog_Excel.FileName) + "\Temp_DRANERO\" & DataGridView_Nomenclature.Item("Column_Nom_Bloc", Increment_ligne).Value & ".jpg"
+            Dim chemin_Image_exportation As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(SaveFileDialog_Excel.FileName), "Temp_DRANERO", DataGridView_Nomenclature.Item("Column_Nom_Bloc", Increment_ligne).Value & ".jpg")
             Dim bmp_DataGridView As Bitmap = DirectCast(DataGridView_Nomenclature.Item("Column_IMAGE", Increment_ligne).Value, Bitmap)
             bmp_DataGridView.Save(chemin_Image_exportation, System.Drawing.Imaging.ImageFormat.Jpeg)
 

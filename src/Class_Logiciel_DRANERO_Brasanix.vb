@@ -13,7 +13,7 @@ Public Class Class_Logiciel_DRANERO_Brasanix
     Public Sub Verification_Dossier_User()
         IO.Directory.CreateDirectory(Path_Dossier_User)
         If Not IO.File.Exists(Path_myplsbrasanix_ini) Then
-            Dim Path_Modele As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Class_Logiciel_DRANERO_Brasanix).Assembly.Location), "Modeles", "myplsbrasanix.ini")
+            Dim Path_Modele As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Modeles", "myplsbrasanix.ini")
             IO.File.Copy(Path_Modele, Path_myplsbrasanix_ini)
         End If
     End Sub

@@ -245,7 +245,7 @@ Partial Public Class Form_DRANERO_BrasaNix
         If SaveFileDialog_Excel_XLSX.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim Str_adresse_excel As String = SaveFileDialog_Excel_XLSX.FileName
         Active_Progress_bar()
-        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "Modeles", "Modele_Nomenclature.xlsx"), Str_adresse_excel, True)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Modeles", "Modele_Nomenclature.xlsx"), Str_adresse_excel, True)
         Using Class_Excel As New Class_DRANERO_Excel
             If Bool_avec_image = True Then
                 Class_Excel.Nomenclature_dans_excel_AVEC_IMAGE(DataGridView_Nomenclature, OpenFileDialog_DWG, SaveFileDialog_Excel_XLSX, Str_adresse_excel)

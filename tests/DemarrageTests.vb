@@ -1,7 +1,12 @@
 ''' <summary>Jobs A1-A7: the start, the licence window and its three checks; FileInUse through Save_AS_DB.</summary>
 Public Class DemarrageTests
 
-    Private ReadOnly Logiciel As New Class_Logiciel_DRANERO_Brasanix
+    Private ReadOnly Logiciel As Class_Logiciel_DRANERO_Brasanix
+
+    Public Sub New()
+        Ui.Vus.Clear() ' Ui first: it points the settings folder into the run's folder
+        Logiciel = New Class_Logiciel_DRANERO_Brasanix
+    End Sub
 
     ''' <summary>Fresh settings file from the default one, with this e-mail.</summary>
     Private Sub Parametres(Email As String)
@@ -16,9 +21,14 @@ Public Class DemarrageTests
         Return New Class_Fichier_Ini().Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL")
     End Function
 
-    ''' <summary>The next modal window is Form_Connexion: Action drives it.</summary>
+    ''' <summary>Answers the next modal window after Ui's timer tick: Mono does not re-enter a busy timer,
+    ''' so the dialogs that the answer opens are answered only then.</summary>
+    Private Sub Plus_tard(Action As Action(Of Form))
+        Ui.Repondre(Sub(f) f.BeginInvoke(Sub() Action(f)))
+    End Sub
+
     Private Sub Sur(Action As Action(Of Form_Connexion))
-        Ui.Repondre(Sub(f) Action(CType(f, Form_Connexion)))
+        Plus_tard(Sub(f) Action(CType(f, Form_Connexion)))
     End Sub
 
     ''' <summary>Shows Form_Connexion as a dialog, answered by the queue.</summary>
@@ -37,7 +47,6 @@ Public Class DemarrageTests
     Public Sub Demarrage_repare_les_parametres_et_finit_sans_licence()
         Directory.CreateDirectory(Logiciel.Path_Dossier_User)
         File.WriteAllText(Logiciel.Path_myplsbrasanix_ini, "<DRANERO-BRASANIX><SOCIETE>")
-        Ui.Vus.Clear()
         Dim Vue As Type = Nothing
         Dim e As New ApplicationServices.StartupEventArgs(New ObjectModel.ReadOnlyCollection(Of String)(New List(Of String)))
         Ui.Saisir("a1@exemple.fr")
@@ -135,7 +144,7 @@ Public Class DemarrageTests
         Ui.Cliquer("OK")
         Assert.NotEqual(DialogResult.OK, Montrer())
         Assert.Contains(Ui.Vus, Function(v) v.Contains("clef introuvable"))
-        Assert.False(NomenclaturesDWG.My.MyProject.Forms.Form_DRANERO_BrasaNix.bool_KEY_USB)
+        Ui.Executer(Sub() Assert.False(NomenclaturesDWG.My.MyProject.Forms.Form_DRANERO_BrasaNix.bool_KEY_USB))
     End Sub
 
     <Fact>
@@ -165,10 +174,12 @@ Public Class DemarrageTests
         Dim Cible As String = Dessins.Ecrire("occupe")
         Dim Db = Dessins.Lire(Plan)
         Dim Enregistre As Boolean = True
-        Ui.Vus.Clear()
         Using Tenu As New FileStream(Cible, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
-            Ui.Fichier(Cible)
-            Ui.Cliquer("Yes")
+            Plus_tard(Sub(f)
+                          f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Cible
+                          Ui.Bouton(f, "Save").PerformClick()
+                      End Sub)
+            Ui.Cliquer("OK") ' replace the existing file
             Ui.Cliquer("OK")
             Ui.Executer(Sub() Call New Class_DRANERO_Teigha().Save_AS_DB(Db, Enregistre, Nothing, Db.OriginalFileVersion))
         End Using

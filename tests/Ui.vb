@@ -7,6 +7,7 @@
 Public Module Ui
 
     Private ReadOnly Hote As Control
+    Private ErreurFil As Exception
     Private ReadOnly Reponses As New Queue(Of Action(Of Form))
     Private ReadOnly Repondus As New List(Of Form)
     Public ReadOnly Vus As New List(Of String)
@@ -20,6 +21,9 @@ Public Module Ui
         Dim Created As Control = Nothing
         Dim Fil As New Threading.Thread(
             Sub()
+                ' An exception escaping a handler fails the test that runs, instead of ending the loop.
+                Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                AddHandler Application.ThreadException, Sub(o, ev) ErreurFil = ev.Exception
                 Created = New Control()
                 Created.CreateControl()
                 Dim Minuterie As New Timer With {.Interval = 100}
@@ -47,6 +51,8 @@ Public Module Ui
                 End Try
             End Sub))
         Reponses.Clear()
+        If Erreur Is Nothing Then Erreur = ErreurFil
+        ErreurFil = Nothing
         If Erreur IsNot Nothing Then Throw New Exception(Erreur.Message, Erreur)
     End Sub
 
@@ -105,7 +111,8 @@ Public Module Ui
         Repondus.Add(Ouvert)
         Dim Message = Ouvert.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Vus.Add(Ouvert.Text & ": " & If(Message IsNot Nothing, CStr(Message.GetValue(Ouvert)), String.Join(" ", Tous(Ouvert).OfType(Of Label).Select(Function(l) l.Text))))
-        Reponse(Ouvert)
+        ' Posted, so that a window opened by the answer is watched in its turn.
+        Hote.BeginInvoke(New MethodInvoker(Sub() Reponse(Ouvert)))
     End Sub
 
 End Module
