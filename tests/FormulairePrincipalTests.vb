@@ -1,8 +1,9 @@
 ''' <summary>Jobs B1-B10 and D1-D5: the main form (default instance), its drawing, its help and licence tab.</summary>
 Public Class FormulairePrincipalTests
 
-    ''' <summary>The settings file exists before the form's Load reads it, as the start (A1) makes sure.</summary>
+    ''' <summary>The settings file exists before the form's Load reads it, as the start (A1) makes sure; Ui first, as it sets XDG_CONFIG_HOME.</summary>
     Public Sub New()
+        Ui.Vus.Clear()
         Call New Class_Fichier_Ini().Verification_Fichier_INI()
     End Sub
 
@@ -15,8 +16,8 @@ Public Class FormulairePrincipalTests
     End Sub
 
     ''' <summary>Writes a drawing, opens it through Fichier > Ouvrir and returns its path.</summary>
-    Private Shared Function Ouvrir(Optional Contenu As String = Dessins.Exemple) As String
-        Dim Chemin As String = Dessins.Ecrire(Contenu)
+    Private Shared Function Ouvrir() As String
+        Dim Chemin As String = Dessins.Ecrire()
         Principal.Ouvrir(Chemin)
         Ui.Vus.Clear()
         Return Chemin

@@ -6,7 +6,8 @@ Public Module Principal
 
     Public Function Forme() As Form_DRANERO_BrasaNix
         Dim F As Form_DRANERO_BrasaNix = NomenclaturesDWG.My.MyProject.Forms.Form_DRANERO_BrasaNix
-        If Not F.Visible Then F.Show()
+        ' The settings file that Load reads is made first, as the start does.
+        If Not F.Visible Then Call New Class_Fichier_Ini().Verification_Fichier_INI() : F.Show()
         Return F
     End Function
 

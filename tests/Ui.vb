@@ -93,8 +93,6 @@ Public Module Ui
     Private Attente As Form, Depuis As Date
 
     Private Sub Surveiller(sender As Object, e As EventArgs)
-        ' Mono shows a file dialog again in the same window: once hidden, it may be answered anew.
-        Repondus.RemoveAll(Function(f) Not f.Visible)
         Dim Ouvert As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Repondus.Contains(f))
         If Ouvert Is Nothing Then Return
         Dim Reponse As Action(Of Form) = Nothing
@@ -109,6 +107,8 @@ Public Module Ui
             Vus.Add("SANS REPONSE")
         End If
         Repondus.Add(Ouvert)
+        ' Mono shows a file dialog again in the same window: once hidden, it may be answered anew.
+        AddHandler Ouvert.VisibleChanged, Sub(o, a) If Not CType(o, Form).Visible Then Repondus.Remove(CType(o, Form))
         Dim Message = Ouvert.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Vus.Add(Ouvert.Text & ": " & If(Message IsNot Nothing, CStr(Message.GetValue(Ouvert)), String.Join(" ", Tous(Ouvert).OfType(Of Label).Select(Function(l) l.Text))))
         ' Posted, so that a window opened by the answer is watched in its turn.
