@@ -466,17 +466,18 @@ Namespace Teigha.DatabaseServices
         End Sub
     End Class
 
-    Public Class BlockTableRecordEnumerator
-        Implements IEnumerator(Of ObjectId)
-        Private ReadOnly m_ids As List(Of ObjectId)
+    ''' <summary>Walks a list; reading Current before the first or after the last item fails.</summary>
+    Public Class ListEnumerator(Of T)
+        Implements IEnumerator(Of T)
+        Private ReadOnly m_items As List(Of T)
         Private m_pos As Integer = -1
-        Friend Sub New(ids As List(Of ObjectId))
-            m_ids = ids
+        Friend Sub New(items As List(Of T))
+            m_items = items
         End Sub
-        Public ReadOnly Property Current As ObjectId Implements IEnumerator(Of ObjectId).Current
+        Public ReadOnly Property Current As T Implements IEnumerator(Of T).Current
             Get
-                If m_pos < 0 OrElse m_pos >= m_ids.Count Then Throw New InvalidOperationException()
-                Return m_ids(m_pos)
+                If m_pos < 0 OrElse m_pos >= m_items.Count Then Throw New InvalidOperationException()
+                Return m_items(m_pos)
             End Get
         End Property
         Private ReadOnly Property Current1 As Object Implements IEnumerator.Current
@@ -485,13 +486,20 @@ Namespace Teigha.DatabaseServices
             End Get
         End Property
         Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-            If m_pos < m_ids.Count Then m_pos += 1
-            Return m_pos < m_ids.Count
+            If m_pos < m_items.Count Then m_pos += 1
+            Return m_pos < m_items.Count
         End Function
         Public Sub Reset() Implements IEnumerator.Reset
             m_pos = -1
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    Public Class BlockTableRecordEnumerator
+        Inherits ListEnumerator(Of ObjectId)
+        Friend Sub New(ids As List(Of ObjectId))
+            MyBase.New(ids)
         End Sub
     End Class
 
@@ -715,30 +723,9 @@ Namespace Teigha.DatabaseServices
     End Structure
 
     Public Class ResultBufferEnumerator
-        Implements IEnumerator
-        Private ReadOnly m_values As List(Of TypedValue)
-        Private m_pos As Integer = -1
+        Inherits ListEnumerator(Of TypedValue)
         Friend Sub New(values As List(Of TypedValue))
-            m_values = values
-        End Sub
-        ' Reading Current before the first or after the last value fails.
-        Public ReadOnly Property Current As TypedValue
-            Get
-                If m_pos < 0 OrElse m_pos >= m_values.Count Then Throw New InvalidOperationException("No current value")
-                Return m_values(m_pos)
-            End Get
-        End Property
-        Private ReadOnly Property Current1 As Object Implements IEnumerator.Current
-            Get
-                Return Current
-            End Get
-        End Property
-        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-            If m_pos < m_values.Count Then m_pos += 1
-            Return m_pos < m_values.Count
-        End Function
-        Public Sub Reset() Implements IEnumerator.Reset
-            m_pos = -1
+            MyBase.New(values)
         End Sub
     End Class
 
