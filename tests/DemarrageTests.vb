@@ -21,14 +21,8 @@ Public Class DemarrageTests
         Return New Class_Fichier_Ini().Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL")
     End Function
 
-    ''' <summary>Answers the next modal window after Ui's timer tick: Mono does not re-enter a busy timer,
-    ''' so the dialogs that the answer opens are answered only then.</summary>
-    Private Sub Plus_tard(Action As Action(Of Form))
-        Ui.Repondre(Sub(f) f.BeginInvoke(Sub() Action(f)))
-    End Sub
-
     Private Sub Sur(Action As Action(Of Form_Connexion))
-        Plus_tard(Sub(f) Action(CType(f, Form_Connexion)))
+        Ui.Repondre(Sub(f) Action(CType(f, Form_Connexion)))
     End Sub
 
     ''' <summary>Shows Form_Connexion as a dialog, answered by the queue.</summary>
@@ -175,7 +169,7 @@ Public Class DemarrageTests
         Dim Db = Dessins.Lire(Plan)
         Dim Enregistre As Boolean = True
         Using Tenu As New FileStream(Cible, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
-            Plus_tard(Sub(f)
+            Ui.Repondre(Sub(f)
                           f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Cible
                           Ui.Bouton(f, "Save").PerformClick()
                       End Sub)
