@@ -129,6 +129,7 @@ Public Class Class_DRANERO_Navigation_Plan
     Public Sub panel1_Click(ByRef MYform As Object, ByRef Panel1 As Panel, ByVal e As System.EventArgs)
         ' The panel gets the focus so that it receives the mouse wheel events used for zooming.
         MYform.ActiveControl = CType(Panel1, Panel)
+        Panel1.Focus()
     End Sub
 
     ''' <summary>

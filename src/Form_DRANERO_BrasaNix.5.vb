@@ -48,6 +48,7 @@ Partial Public Class Form_DRANERO_BrasaNix
         hDevice = Nothing
         db = Nothing
         ToolStripComboBox_Liste_presentation.Items.Clear()
+        DataGridView_Nomenclature.Rows.Clear()
         CheckedListBox_save_layer_ON_OFF.Items.Clear()
         CheckedListBox_Save_Layer_Freez.Items.Clear()
         bool_use_claque = False

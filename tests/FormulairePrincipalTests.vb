@@ -159,8 +159,28 @@ Public Class FormulairePrincipalTests
         Assert.Equal(V1.Height, V2.Height, 6)
         Assert.Equal(V1.CenterPoint.Y, V2.CenterPoint.Y, 6)
         Assert.True(V2.CenterPoint.X < V1.CenterPoint.X)
+        ' Mono sends the wheel to the focused control: a click in the drawing must give panel1 the focus.
         Souris("OnClick", EventArgs.Empty)
-        Ui.Executer(Sub() Assert.Equal("panel1", F().ActiveControl.Name))
+        Ui.Executer(Sub() Assert.True(F().Controls.Find("panel1", True).Single().Focused))
+    End Sub
+
+    <Fact>
+    Public Sub Barre_de_progression_montree_avancee_puis_cachee()
+        Ouvrir()
+        Dim Valeurs As New List(Of Integer)
+        Dim Visible As Boolean = True
+        Ui.Executer(Sub()
+                        Dim Barre = F().ToolStripProgressBar_DWG
+                        ' Progress_Bar_UP refreshes the status strip: each paint shows the bar as the user sees it.
+                        Dim Releve As PaintEventHandler = Sub(o, ev) If Barre.Visible Then Valeurs.Add(Barre.Value)
+                        AddHandler F().StatusStrip_Présentations.Paint, Releve
+                        F().ToolStripMenuItem_sup_solid.PerformClick()
+                        RemoveHandler F().StatusStrip_Présentations.Paint, Releve
+                        Visible = Barre.Visible
+                    End Sub)
+        Assert.True(Valeurs.Count > 1)
+        Assert.True(Valeurs.Last() > Valeurs.First())
+        Assert.False(Visible)
     End Sub
 
     <Fact>

@@ -1,13 +1,12 @@
 ''' <summary>Jobs C1-C5 and B11: the parts list, its Excel export and import, block view and images, hatch removal.</summary>
 Public Class NomenclatureTests
 
-    ''' <summary>Opens a fresh copy of the drawing with an empty grid and both options off.</summary>
+    ''' <summary>Opens a fresh copy of the drawing with both options off.</summary>
     Private Function Ouvrir(Optional Contenu As String = Dessins.Exemple) As String
         Dim Chemin As String = Dessins.Ecrire(Contenu)
         Call New Class_Fichier_Ini().Verification_Fichier_INI()
         Principal.Ouvrir(Chemin)
         Ui.Executer(Sub()
-                        Forme().DataGridView_Nomenclature.Rows.Clear()
                         Forme().ToolStripMenuItem_NOVA.Checked = False
                         Forme().ToolStripMenuItem_importer_seuelement_bloc_visible.Checked = False
                     End Sub)
@@ -54,6 +53,29 @@ Public Class NomenclatureTests
         L = Lignes()
         Assert.Equal({"Robinet", "ACME", "P-12"}, {L("VANNE")("Column_Nomenclature_Description_Visible"), L("VANNE")("Fabricant"), L("POMPE")("REFERENCE")})
         Assert.Equal(3, CInt(L("VANNE")("Column_Quantité")))
+    End Sub
+
+    <Fact>
+    Public Sub Un_autre_dessin_ne_recoit_pas_la_liste_du_precedent()
+        Ouvrir()
+        Rafraichir()
+        Mettre("POMPE", "Fabricant", "ACME")
+        Mettre("POMPE", "REFERENCE", "P-12")
+        Rafraichir()
+        ' Drawing 2 holds its own saved POMPE values; it is opened straight from Fichier > Ouvrir.
+        Dim Second As String = Dessins.Ecrire(Dessins.Exemple.Replace("</drawing>", "<dictionary name=""DRANERO_NOMENCLATURE""><xrecord name=""POMPE"">" &
+            "<value code=""1"">Pompe 2</value><value code=""1"">AUTRE</value><value code=""1"">Q-7</value></xrecord></dictionary></drawing>"))
+        Ui.Fichier(Second)
+        Ui.Executer(Sub() Forme().OuvrirToolStripMenuItem.PerformClick())
+        Assert.Empty(Lignes())
+        Rafraichir()
+        Dim L = Lignes()
+        Assert.Equal({"Pompe 2", "AUTRE", "Q-7"}, {L("POMPE")("Column_Nomenclature_Description_Visible"), L("POMPE")("Fabricant"), L("POMPE")("REFERENCE")})
+        Dim Entrees = System.Xml.Linq.XDocument.Load(Second).Descendants("dictionary").Single(Function(d) d.@name = "DRANERO_NOMENCLATURE").Elements("xrecord")
+        Assert.Equal({"POMPE"}, Entrees.Select(Function(x) x.@name))
+        ' Closing the drawing (toolbar) empties the list too.
+        Ui.Executer(Sub() Forme().ToolStripButton_close_dwg.PerformClick())
+        Assert.Empty(Lignes())
     End Sub
 
     <Fact>

@@ -16,7 +16,6 @@ Public Module Ui
     Sub New()
         Directory.CreateDirectory(Dossier)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Dossier, "config"))
-        Environment.SetEnvironmentVariable("MONO_IOMAP", "all")
         Dim Pret As New Threading.ManualResetEvent(False)
         Dim Created As Control = Nothing
         Dim Fil As New Threading.Thread(

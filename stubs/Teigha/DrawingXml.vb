@@ -1,6 +1,6 @@
 ' Stand-in for the Teigha (ODA) drawing SDK: the plain XML form that Database.ReadDwgFile / Save / SaveAs
-' use in place of DWG (the file keeps its .dwg name). Missing attributes take defaults (0, layer "0",
-' colour 256 = by layer, scale 1); handles are hex strings, new ones are allocated above the highest.
+' use in place of DWG (the file keeps its .dwg name). Missing attributes take defaults (0, scale 1, an entity's
+' layer "0" and colour 256 = by layer, a layer's colour 7); handles are hex strings, new ones are allocated above the highest.
 ' <drawing version="AC1032" current="Model">             version: DwgVersion name; current: current layout
 '   <layer name="0" off="false" frozen="false" color="7"/>
 '   <block name="VANNE" description="Vanne 1/4 tour">   named block definition. name="*U2" trueName="VANNE_DYN":
