@@ -1,8 +1,9 @@
 ''' <summary>
 ''' Parts list of the drawing: one grid row per block name of model space. Names are resolved as
 ''' Class_DRANERO_Teigha resolves them when it reads the grid (dynamic true name, visibility
-''' state, NOVA trim, REFERENCE attribute). The values typed in the grid are kept in the drawing,
-''' one Xrecord per row name in the DRANERO_NOMENCLATURE dictionary of the named-objects dictionary.
+''' state, REFERENCE attribute); the refresh does not run with the NOVA option on. The values
+''' typed in the grid are kept in the drawing, one Xrecord per row name in the
+''' DRANERO_NOMENCLATURE dictionary of the named-objects dictionary.
 ''' </summary>
 Public Class Class_DRANERO_Nomenclature
     Implements IDisposable
@@ -78,7 +79,6 @@ Public Class Class_DRANERO_Nomenclature
                                     Str_Visibilite = Etat_visibilite(BlockRef)
                                     If Str_Visibilite <> "" Then Str_Nom = Verification_visiblite_bloc_dynamique(DataGridView_Nomenclature, oID, Str_Nom, False)
                                 End If
-                                Str_Nom = Nom_NOVA(Str_Nom)
                                 Dim Str_Nom_prime As String = Str_Nom
                                 Dim Str_Reference As String = ""
                                 If Coche_Att_Reference.Contains(Str_Nom_prime) Then
@@ -237,18 +237,6 @@ Public Class Class_DRANERO_Nomenclature
             ta.Commit()
         End Using
     End Sub
-
-    ''' <summary>
-    ''' The NOVA trim of Class_DRANERO_Teigha: an 11-character tail starting with "_" or "-" is cut.
-    ''' </summary>
-    Private Function Nom_NOVA(ByVal Str_Nom As String) As String
-        If Form_DRANERO_BrasaNix.ToolStripMenuItem_NOVA.Checked = True AndAlso Str_Nom.Length > 11 Then
-            If Str_Nom(Str_Nom.Length - 11) = "_" Or Str_Nom(Str_Nom.Length - 11) = "-" Then
-                Return Str_Nom.Substring(0, Str_Nom.Length - 11)
-            End If
-        End If
-        Return Str_Nom
-    End Function
 
     Private Function Etat_visibilite(ByRef BlockRef As Teigha.DatabaseServices.BlockReference) As String
         For Each Prop As Teigha.DatabaseServices.DynamicBlockReferenceProperty In BlockRef.DynamicBlockReferencePropertyCollection

@@ -55,7 +55,7 @@ Public Module Dessins
     ''' <summary>Reads a drawing through the stand-in, as the program's classes do.</summary>
     Public Function Lire(Chemin As String) As Teigha.DatabaseServices.Database
         Dim Db As New Teigha.DatabaseServices.Database(False, False)
-        Db.ReadDwgFile(Chemin, IO.FileShare.ReadWrite, True, "")
+        Db.ReadDwgFile(Chemin, Teigha.DatabaseServices.FileOpenMode.OpenForReadAndAllShare, False, "")
         Return Db
     End Function
 

@@ -142,27 +142,6 @@ Public Class NomenclatureTests
     End Sub
 
     <Fact>
-    Public Sub Noms_NOVA_tronques()
-        Dim Chemin = Ouvrir(Dessins.Exemple.Replace("""VANNE""", """VA_0123456789""").Replace("""POMPE""", """VA-9876543210"""))
-        Using Db = Dessins.Lire(Chemin)
-            Try
-                Ui.Executer(Sub()
-                                Forme().ToolStripMenuItem_NOVA.Checked = True
-                                Using N As New Class_DRANERO_Nomenclature
-                                    N.MAJ_Nomenclature_du_DWG_NEW_VERSION_2017(Db, False, Forme().DataGridView_Nomenclature)
-                                End Using
-                            End Sub)
-                Dim L = Lignes()
-                Assert.Equal({"VA", "VANNE_DYNFerme"}, L.Keys)
-                Assert.Equal(5, CInt(L("VA")("Column_Quantité")))
-                Noms_relus(Db)
-            Finally
-                Ui.Executer(Sub() Forme().ToolStripMenuItem_NOVA.Checked = False)
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub Export_excel_avec_et_sans_images()
         Ouvrir()
         Rafraichir()

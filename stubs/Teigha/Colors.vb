@@ -3,7 +3,6 @@ Namespace Teigha.Colors
     Public Enum ColorMethod
         ByLayer = &HC0
         ByBlock = &HC1
-        ByColor = &HC2
         ByAci = &HC3
         None = &HC8
     End Enum
@@ -33,11 +32,6 @@ Namespace Teigha.Colors
         Public ReadOnly Property ColorMethod As ColorMethod
             Get
                 Return m_method
-            End Get
-        End Property
-        Public ReadOnly Property IsByLayer As Boolean
-            Get
-                Return m_method = ColorMethod.ByLayer
             End Get
         End Property
         Public Overrides Function ToString() As String

@@ -1,15 +1,11 @@
 ' Stand-in for the Teigha (ODA) drawing SDK, namespace Teigha.DatabaseServices: the in-memory Database, transactions and layouts.
 Namespace Teigha.DatabaseServices
     Public Enum FileOpenMode
-        OpenForReadAndReadShare = 1
         OpenForReadAndWriteNoShare = 2
         OpenForReadAndAllShare = 3
-        OpenTryForReadShare = 4
     End Enum
 
     Public Enum DwgVersion
-        AC1014 = 21
-        AC1015 = 23
         AC1018 = 25
         AC1021 = 27
         AC1024 = 29
@@ -110,14 +106,6 @@ Namespace Teigha.DatabaseServices
                 m_db.CurrentLayoutInternal = l
             End Set
         End Property
-        Public Function GetLayoutId(name As String) As ObjectId
-            Dim l = m_db.FindLayout(name)
-            If l Is Nothing Then Return ObjectId.Null
-            Return l.ObjectId
-        End Function
-        Public Function LayoutExists(name As String) As Boolean
-            Return m_db.FindLayout(name) IsNot Nothing
-        End Function
         Public Function CreateLayout(name As String) As ObjectId
             If m_db.FindLayout(name) IsNot Nothing Then Throw New Teigha.Runtime.Exception(Runtime.ErrorStatus.DuplicateRecordName, "Layout exists: " & name)
             Return m_db.AddLayout(name, m_db.Layouts.Select(Function(l) l.TabOrder).DefaultIfEmpty(0).Max() + 1, 0).ObjectId
@@ -215,7 +203,6 @@ Namespace Teigha.DatabaseServices
             l.m_handle = handle
             l.m_btr = btr : btr.m_layout = l
             m_layoutDict.SetAt(name, l)
-            l.OverallViewport.m_owner = btr
             AddObject(l.OverallViewport)
             Return l
         End Function
@@ -327,28 +314,9 @@ Namespace Teigha.DatabaseServices
                 Return m_version
             End Get
         End Property
-        ' Model-space extents computed from the entities (origin when empty).
-        Public ReadOnly Property Extmin As Point3d
-            Get
-                Return ModelExtents().MinPoint
-            End Get
-        End Property
-        Public ReadOnly Property Extmax As Point3d
-            Get
-                Return ModelExtents().MaxPoint
-            End Get
-        End Property
-        Private Function ModelExtents() As Extents3d
-            Dim ms = TryCast(FindLayout("Model"), Layout)
-            If ms Is Nothing Then Return New Extents3d(Point3d.Origin, Point3d.Origin)
-            Return ms.Extents
-        End Function
 
         Public Sub ReadDwgFile(fileName As String, mode As FileOpenMode, allowCPConversion As Boolean, password As String)
-            Dim share = If(mode = FileOpenMode.OpenForReadAndAllShare, IO.FileShare.ReadWrite, If(mode = FileOpenMode.OpenForReadAndWriteNoShare, IO.FileShare.None, IO.FileShare.Read))
-            ReadDwgFile(fileName, share, allowCPConversion, password)
-        End Sub
-        Public Sub ReadDwgFile(fileName As String, share As IO.FileShare, allowCPConversion As Boolean, password As String)
+            Dim share = If(mode = FileOpenMode.OpenForReadAndAllShare, IO.FileShare.ReadWrite, IO.FileShare.None)
             Dim doc As XDocument
             Try
                 Using fs As New IO.FileStream(fileName, IO.FileMode.Open, IO.FileAccess.Read, share)

@@ -3,7 +3,6 @@ Namespace Teigha.DatabaseServices
     Public Enum OpenMode
         ForRead = 0
         ForWrite = 1
-        ForNotify = 2
     End Enum
 
     Public Structure Handle
@@ -53,16 +52,6 @@ Namespace Teigha.DatabaseServices
                 Return New ObjectId()
             End Get
         End Property
-        Public ReadOnly Property IsNull As Boolean
-            Get
-                Return m_obj Is Nothing
-            End Get
-        End Property
-        Public ReadOnly Property IsValid As Boolean
-            Get
-                Return m_obj IsNot Nothing
-            End Get
-        End Property
         Public ReadOnly Property IsErased As Boolean
             Get
                 Return m_obj IsNot Nothing AndAlso m_obj.IsErased
@@ -97,12 +86,6 @@ Namespace Teigha.DatabaseServices
             If m_obj.IsErased AndAlso Not openErased Then Throw New Teigha.Runtime.Exception(Runtime.ErrorStatus.WasErased, "Object was erased")
             Return m_obj
         End Function
-        Public Shared Operator =(a As ObjectId, b As ObjectId) As Boolean
-            Return a.m_obj Is b.m_obj
-        End Operator
-        Public Shared Operator <>(a As ObjectId, b As ObjectId) As Boolean
-            Return a.m_obj IsNot b.m_obj
-        End Operator
         Public Overrides Function Equals(obj As Object) As Boolean
             Return TypeOf obj Is ObjectId AndAlso CType(obj, ObjectId).m_obj Is m_obj
         End Function
@@ -126,7 +109,6 @@ Namespace Teigha.DatabaseServices
         Friend ReadOnly Serial As Long
         Friend m_db As Database
         Friend m_handle As Long
-        Friend m_owner As DBObject
         Private m_erased As Boolean
         Private m_xdata As ResultBuffer
         Public Sub New()
@@ -151,12 +133,6 @@ Namespace Teigha.DatabaseServices
         Public ReadOnly Property Database As Database
             Get
                 Return m_db
-            End Get
-        End Property
-        Public ReadOnly Property OwnerId As ObjectId
-            Get
-                If m_owner Is Nothing Then Return ObjectId.Null
-                Return m_owner.ObjectId
             End Get
         End Property
         Public ReadOnly Property IsErased As Boolean
@@ -222,8 +198,6 @@ Namespace Teigha.DatabaseServices
 
     Public Class Line
         Inherits Entity
-        Public Sub New()
-        End Sub
         Public Sub New(pointer1 As Point3d, pointer2 As Point3d)
             StartPoint = pointer1 : EndPoint = pointer2
         End Sub
@@ -237,8 +211,6 @@ Namespace Teigha.DatabaseServices
 
     Public Class Circle
         Inherits Entity
-        Public Sub New()
-        End Sub
         Public Sub New(center As Point3d, normal As Vector3d, radius As Double)
             Me.Center = center : Me.Radius = radius
         End Sub
@@ -321,7 +293,6 @@ Namespace Teigha.DatabaseServices
             End Get
         End Property
         Public Function AppendAttribute(attr As AttributeReference) As ObjectId
-            attr.m_owner = m_ref
             Items.Add(attr)
             If m_ref.m_db IsNot Nothing Then m_ref.m_db.AddObject(attr)
             Return attr.ObjectId
@@ -354,9 +325,6 @@ Namespace Teigha.DatabaseServices
                 m_ref.VisibilityState = CStr(value)
             End Set
         End Property
-        Public Function GetAllowedValues() As Object()
-            Return m_ref.DynamicDefinition.VisibilityStates.Cast(Of Object)().ToArray()
-        End Function
     End Class
 
     Public Class DynamicBlockReferencePropertyCollection
@@ -516,7 +484,6 @@ Namespace Teigha.DatabaseServices
         Public Property Comments As String = ""
         Public Property Origin As Point3d
         Public Function AppendEntity(entity As Entity) As ObjectId
-            entity.m_owner = Me
             Entities.Add(entity)
             If m_db IsNot Nothing Then m_db.AddEntity(entity)
             Return entity.ObjectId
@@ -524,11 +491,6 @@ Namespace Teigha.DatabaseServices
         Public ReadOnly Property HasAttributeDefinitions As Boolean
             Get
                 Return Entities.Any(Function(e) TypeOf e Is AttributeDefinition AndAlso Not e.IsErased)
-            End Get
-        End Property
-        Public ReadOnly Property IsAnonymous As Boolean
-            Get
-                Return Name.StartsWith("*") AndAlso Not IsLayout
             End Get
         End Property
         Public ReadOnly Property IsLayout As Boolean
@@ -579,7 +541,6 @@ Namespace Teigha.DatabaseServices
         End Property
         Friend Function AddRecord(rec As DBObject) As ObjectId
             If Has(RecordName(rec)) Then Throw New Teigha.Runtime.Exception(Runtime.ErrorStatus.DuplicateRecordName, "Duplicate record name: " & RecordName(rec))
-            rec.m_owner = Me
             Records.Add(rec)
             If m_db IsNot Nothing Then m_db.AddObject(rec)
             Return rec.ObjectId
@@ -661,7 +622,6 @@ Namespace Teigha.DatabaseServices
         End Function
         Public Function SetAt(key As String, value As DBObject) As ObjectId
             Dim i = IndexOf(key)
-            value.m_owner = Me
             If value.m_db Is Nothing AndAlso m_db IsNot Nothing Then m_db.AddObject(value)
             If i >= 0 Then
                 Entries(i) = New KeyValuePair(Of String, DBObject)(key, value)
@@ -692,13 +652,6 @@ Namespace Teigha.DatabaseServices
 
     Public Enum DxfCode
         Text = 1
-        Real = 40
-        Int16 = 70
-        Int32 = 90
-        Bool = 290
-        XTextString = 300
-        ExtendedDataAsciiString = 1000
-        ExtendedDataRegAppName = 1001
     End Enum
 
     Public Structure TypedValue

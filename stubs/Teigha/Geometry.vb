@@ -15,12 +15,6 @@ Namespace Teigha.Geometry
                 Return m_y
             End Get
         End Property
-        Public Shared Operator =(a As Point2d, b As Point2d) As Boolean
-            Return a.m_x = b.m_x AndAlso a.m_y = b.m_y
-        End Operator
-        Public Shared Operator <>(a As Point2d, b As Point2d) As Boolean
-            Return Not a = b
-        End Operator
         Public Overrides Function ToString() As String
             Return String.Format(Globalization.CultureInfo.InvariantCulture, "({0},{1})", m_x, m_y)
         End Function
@@ -60,29 +54,11 @@ Namespace Teigha.Geometry
         Public Function TransformBy(m As Matrix3d) As Vector3d
             Return New Vector3d(m(0, 0) * m_x + m(0, 1) * m_y + m(0, 2) * m_z, m(1, 0) * m_x + m(1, 1) * m_y + m(1, 2) * m_z, m(2, 0) * m_x + m(2, 1) * m_y + m(2, 2) * m_z)
         End Function
-        Public Shared Operator +(a As Vector3d, b As Vector3d) As Vector3d
-            Return New Vector3d(a.m_x + b.m_x, a.m_y + b.m_y, a.m_z + b.m_z)
-        End Operator
-        Public Shared Operator -(a As Vector3d, b As Vector3d) As Vector3d
-            Return New Vector3d(a.m_x - b.m_x, a.m_y - b.m_y, a.m_z - b.m_z)
-        End Operator
         Public Shared Operator -(a As Vector3d) As Vector3d
             Return New Vector3d(-a.m_x, -a.m_y, -a.m_z)
         End Operator
-        Public Shared Operator *(a As Vector3d, s As Double) As Vector3d
-            Return New Vector3d(a.m_x * s, a.m_y * s, a.m_z * s)
-        End Operator
-        Public Shared Operator *(s As Double, a As Vector3d) As Vector3d
-            Return a * s
-        End Operator
         Public Shared Operator /(a As Vector3d, s As Double) As Vector3d
             Return New Vector3d(a.m_x / s, a.m_y / s, a.m_z / s)
-        End Operator
-        Public Shared Operator =(a As Vector3d, b As Vector3d) As Boolean
-            Return a.m_x = b.m_x AndAlso a.m_y = b.m_y AndAlso a.m_z = b.m_z
-        End Operator
-        Public Shared Operator <>(a As Vector3d, b As Vector3d) As Boolean
-            Return Not a = b
         End Operator
         Public Overrides Function ToString() As String
             Return String.Format(Globalization.CultureInfo.InvariantCulture, "({0},{1},{2})", m_x, m_y, m_z)
@@ -126,9 +102,6 @@ Namespace Teigha.Geometry
         End Property
         Public Function GetAsVector() As Vector3d
             Return New Vector3d(m_x, m_y, m_z)
-        End Function
-        Public Function DistanceTo(p As Point3d) As Double
-            Return (p - Me).Length
         End Function
         ' Full homogeneous transform: a projective matrix divides by w.
         Public Function TransformBy(m As Matrix3d) As Point3d
@@ -220,9 +193,6 @@ Namespace Teigha.Geometry
         Public Shared Function Displacement(v As Vector3d) As Matrix3d
             Return New Matrix3d(New Double() {1, 0, 0, v.X, 0, 1, 0, v.Y, 0, 0, 1, v.Z, 0, 0, 0, 1})
         End Function
-        Public Shared Function Scaling(factor As Double, center As Point3d) As Matrix3d
-            Return Displacement(center.GetAsVector()) * New Matrix3d(New Double() {factor, 0, 0, 0, 0, factor, 0, 0, 0, 0, factor, 0, 0, 0, 0, 1}) * Displacement(-center.GetAsVector())
-        End Function
         ' Right-handed rotation of angle radians about the axis through center.
         Public Shared Function Rotation(angle As Double, axis As Vector3d, center As Point3d) As Matrix3d
             Dim l = axis.Length
@@ -245,19 +215,6 @@ Namespace Teigha.Geometry
             Next
             Return New Matrix3d(r)
         End Operator
-        Public Function PreMultiplyBy(left As Matrix3d) As Matrix3d
-            Return left * Me
-        End Function
-        Public Function PostMultiplyBy(right As Matrix3d) As Matrix3d
-            Return Me * right
-        End Function
-        Public Function Transpose() As Matrix3d
-            Dim r(15) As Double
-            For i = 0 To 3
-                For j = 0 To 3 : r(i * 4 + j) = Me(j, i) : Next
-            Next
-            Return New Matrix3d(r)
-        End Function
         ' Gauss-Jordan with partial pivoting; a singular matrix throws.
         Public Function Inverse() As Matrix3d
             Dim a = ToArray()

@@ -35,7 +35,6 @@ Namespace Teigha.Runtime
         FileAccessErr
         FileSharingViolation
         BadDwgHeader
-        CantOpenFile
     End Enum
 
     Public Class Exception
