@@ -81,9 +81,10 @@ Public Class Class_DRANERO_Excel
 
         ' Each failing statement is skipped and the method carries on. A failed cell read leaves
         ' the key empty and counts as a blank row toward the stop rule. The completion message is
-        ' shown in every case.
+        ' shown in every case but a workbook that fails to open.
         On Error Resume Next
         oWB = oXL.Workbooks.Open(adresse_open_excel)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         ' With UserControl False, Excel is allowed to close once the program drops its last
         ' reference.
@@ -114,7 +115,7 @@ Public Class Class_DRANERO_Excel
                     Form_DRANERO_BrasaNix.Progress_Bar_UP()
                     ' Only the first grid row with this handle is updated, because of the Exit For
                     ' below. Later rows with the same handle keep their values.
-                    If MyDatagridview.Item("HANDLE", Increment_ligne).Value.ToString = Handel_Excel Then
+                    If Convert.ToString(MyDatagridview.Item("HANDLE", Increment_ligne).Value) = Handel_Excel Then
 
                         ' Columns 2, 3, 5 and 6 are read by position, not by header. The grid must
                         ' keep POSITION_X, POSITION_Y, COULEUR and LAYER at those places in the
@@ -181,6 +182,7 @@ Public Class Class_DRANERO_Excel
 
         On Error Resume Next
         oWB = oXL.Workbooks.Open(adresse_open_excel)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet
@@ -201,7 +203,7 @@ Public Class Class_DRANERO_Excel
                 For Increment_ligne As Integer = 0 To MyDatagridview.RowCount - 1
                     ' The first grid row with a matching handle takes the five sheet columns.
                     ' Later duplicates are left alone.
-                    If MyDatagridview.Item("Column_Handel", Increment_ligne).Value.ToString = Handel_Excel Then
+                    If Convert.ToString(MyDatagridview.Item("Column_Handel", Increment_ligne).Value) = Handel_Excel Then
 
 
                         If Not (MyDatagridview.Item("Column_Reperer", Increment_ligne).Value = oSheet.Cells(11 + Increment, 1).Value) Then
@@ -283,6 +285,7 @@ Public Class Class_DRANERO_Excel
         Dim Titre_de_tableau As String = InputBox(My.Resources.Souhaitez_vous_intégrer_un_tit, "DRANERO-BrasaNix", name_file_dwg)
 
         oWB = oXL.Workbooks.Open(adresse_save_excel)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet
@@ -354,6 +357,7 @@ Public Class Class_DRANERO_Excel
         ' The default title appends today's date to the drawing name.
         Dim Titre_de_tableau As String = InputBox(My.Resources.Souhaitez_vous_intégrer_un_tit, "DRANERO-BrasaNix", name_file_dwg + "-" + period.ToString())
         oWB = oXL.Workbooks.Open(adresse_save_excel)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet
@@ -412,6 +416,7 @@ Public Class Class_DRANERO_Excel
         On Error Resume Next
 
         oWB = oXL.Workbooks.Open(adresse_save_excel)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet
@@ -441,7 +446,7 @@ Public Class Class_DRANERO_Excel
         Next
 
         For i As Integer = 0 To MyDatagridview.ColumnCount - 1
-            oSheet.Rows.Item(i).EntireColumn.AutoFit()
+            oSheet.Cells(1, i + 1).EntireColumn.AutoFit()
         Next
         oXL.ActiveWorkbook.Save()
         oXL.ActiveWorkbook.Close()
@@ -465,6 +470,7 @@ Public Class Class_DRANERO_Excel
         End If
 
         oWB = oXL.Workbooks.Open(adresse_save)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet
@@ -533,6 +539,7 @@ Public Class Class_DRANERO_Excel
         Dim Titre_de_tableau As String = InputBox(My.Resources.Souhaitez_vous_intégrer_un_tit, "DRANERO-BrasaNix", OpenFileDialog_DWG.SafeFileName + " - " + Now.ToLongDateString() + " " + Now.ToLongTimeString())
 
         oWB = oXL.Workbooks.Open(adresse_save)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet
@@ -577,6 +584,7 @@ Public Class Class_DRANERO_Excel
         On Error Resume Next
 
         oWB = oXL.Workbooks.Open(adresse_open)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, "DRANERO-BRASANIX") : Exit Sub
         oXL.Visible = False
         oXL.UserControl = False
         oSheet = oWB.ActiveSheet

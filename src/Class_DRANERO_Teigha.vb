@@ -492,6 +492,7 @@ Public Class Class_DRANERO_Teigha
                                 ' Written as JPEG whatever the extension of the path, replacing
                                 ' any existing file.
                                 bitmap1.Save(Str_Adresse_image, ImageFormat.Jpeg)
+                                bitmap1.Dispose()
                             End If
                             rasterImagePropertyName.Dispose()
                         End Using
@@ -1050,7 +1051,7 @@ Public Class Class_DRANERO_Teigha
         Lm_courant.CreateLayout("DRANERO BRASANIX")
         Dim layoutname As DBDictionary = DirectCast(db.LayoutDictionaryId.GetObject(OpenMode.ForRead), DBDictionary)
         Using layoutname
-            For Each ent As DBDictionaryEntry In layoutname
+            For Each ent As DBDictionaryEntry In layoutname.Cast(Of DBDictionaryEntry).ToList()
                 Form_DRANERO_BrasaNix.Progress_Bar_UP()
                 If Not ent.Key.ToUpper = "MODEL" Then
                     If Not ent.Key.ToUpper = "DRANERO BRASANIX" Then
@@ -1244,6 +1245,7 @@ Public Class Class_DRANERO_Teigha
                                 bFirst = False
                             Else
                                 Using acVpTemp As Teigha.DatabaseServices.Viewport = v.GetObject(OpenMode.ForRead)
+                                    bBox3d.AddExtents(acVpTemp.GeometricExtents)
                                 End Using
                             End If
                         Next

@@ -152,6 +152,7 @@ Public Class Class_PDF
             End If
 
         End If
+        Dialog_PDF1.Dispose()
 
     End Sub
 

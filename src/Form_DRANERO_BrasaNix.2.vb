@@ -393,6 +393,7 @@ Partial Public Class Form_DRANERO_BrasaNix
                 Arret_Progress_bar()
                 Update_DWG()
             End If
+            Form_Select_axe.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -520,6 +521,8 @@ Partial Public Class Form_DRANERO_BrasaNix
             Dim valide As MsgBoxResult = MsgBox("Attention merci de s'assurer que le début du nom du bloc ( nom du bloc avant _xxxxxxxx ) est différent pour chaque réference", MsgBoxStyle.OkCancel, "DRANERO-BrasaNix - Important")
             If valide = MsgBoxResult.Ok Then
                 ToolStripMenuItem_NOVA.Checked = True
+            Else
+                ToolStripMenuItem_NOVA.Checked = False
             End If
         End If
 

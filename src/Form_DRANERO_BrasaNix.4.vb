@@ -43,6 +43,7 @@ Public Class Class_Fichier_Ini
             xmlDoc.Load(Myclass_logiciel.Path_myplsbrasanix_ini)
         Catch ex As Exception
             MsgBox(ex.Message)
+            Return Out_Str_Value
         End Try
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)
@@ -165,6 +166,7 @@ Public Class Class_Fichier_Ini
             xmlDoc.Load(Myclass_logiciel.Path_myplsbrasanix_ini)
         Catch ex As Exception
             MsgBox(ex.Message)
+            Return Out_Bool_Value
         End Try
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)

@@ -69,6 +69,19 @@ Public Class AppelsPublicsTests
         Assert.Equal("X", Relue(2, 4).Value)
         Assert.Equal("Y", Relue(0, 1).Value)
         Assert.Equal("", Relue(1, 3).Value)
+        ' An unreadable settings file: the message, then no value instead of a crash.
+        File.Move(Chemin, Chemin & ".bak")
+        Try
+            Ui.Cliquer("OK") : Ui.Cliquer("OK")
+            Ui.Executer(Sub()
+                            Lu = Ini.Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-VILLE")
+                            Oui = Ini.Function_Bool_Valeur_Fichier_INI_XML("SOCIETE", "")
+                        End Sub)
+        Finally
+            File.Move(Chemin & ".bak", Chemin)
+        End Try
+        Assert.Equal("", Lu)
+        Assert.False(Oui)
     End Sub
 
     <Fact>
@@ -180,16 +193,18 @@ Public Class AppelsPublicsTests
         Ui.Vus.Clear()
         Ui.Cliquer("OK")
         Ui.Executer(Sub()
+                        ' A row without a handle, first in the grid, takes nothing from the sheet.
+                        G.Rows.Insert(0, 1)
                         Using X As New Class_DRANERO_Excel
                             X.Importer_ATTRIBUTS_depuis_excel(G, P)
                         End Using
                     End Sub)
         Assert.Contains(Ui.Vus, Function(v) v.Contains(NomenclaturesDWG.My.Resources.Resources.Importation_effectuée))
-        Assert.Equal(New Object() {0.0, 50.0}, Colonne(G, "POSITION_X"))
-        Assert.Equal(New Object() {12.5, 50.0}, Colonne(G, "POSITION_Y"))
-        Assert.Equal({"0", "GELE"}, Colonne(G, "LAYER"))
-        Assert.Equal({"2", "7"}, Colonne(G, "QUANTITE"))
-        Assert.Equal({"R1", "R2"}, Colonne(G, "REFERENCE"))
+        Assert.Equal(New Object() {Nothing, 0.0, 50.0}, Colonne(G, "POSITION_X"))
+        Assert.Equal(New Object() {Nothing, 12.5, 50.0}, Colonne(G, "POSITION_Y"))
+        Assert.Equal({Nothing, "0", "GELE"}, Colonne(G, "LAYER"))
+        Assert.Equal({Nothing, "2", "7"}, Colonne(G, "QUANTITE"))
+        Assert.Equal({Nothing, "R1", "R2"}, Colonne(G, "REFERENCE"))
     End Sub
 
     <Fact>

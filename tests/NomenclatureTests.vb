@@ -102,6 +102,10 @@ Public Class NomenclatureTests
         Ui.Cliquer("OK")
         Ui.Executer(Sub() Forme().ToolStripMenuItem_NOVA.PerformClick())
         Ui.Executer(Sub() Assert.False(Forme().ToolStripMenuItem_NOVA.Checked))
+        ' Cancel on the warning leaves the option off.
+        Ui.Cliquer("Cancel") : Ui.Cliquer("OK")
+        Ui.Executer(Sub() Forme().ToolStripMenuItem_NOVA.PerformClick())
+        Ui.Executer(Sub() Assert.False(Forme().ToolStripMenuItem_NOVA.Checked))
     End Sub
 
     ''' <summary>Each row's handle is found again by the Teigha code that reads the grid back (same name resolution).</summary>

@@ -599,7 +599,7 @@ Namespace Teigha.DatabaseServices
         End Property
     End Structure
 
-    ''' <summary>Keyed objects in insertion order; keys compare without case; enumeration works on a copy.</summary>
+    ''' <summary>Keyed objects in insertion order; keys compare without case; enumeration is live, so a change during it fails.</summary>
     Public Class DBDictionary
         Inherits DBObject
         Implements IEnumerable(Of DBDictionaryEntry)
@@ -638,7 +638,7 @@ Namespace Teigha.DatabaseServices
             Return o.ObjectId
         End Function
         Public Function GetEnumerator() As IEnumerator(Of DBDictionaryEntry) Implements IEnumerable(Of DBDictionaryEntry).GetEnumerator
-            Return Entries.Where(Function(p) Not p.Value.IsErased).Select(Function(p) New DBDictionaryEntry(p.Key, p.Value.ObjectId)).ToList().GetEnumerator()
+            Return Entries.Where(Function(p) Not p.Value.IsErased).Select(Function(p) New DBDictionaryEntry(p.Key, p.Value.ObjectId)).GetEnumerator()
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
