@@ -50,7 +50,7 @@ Public Class Class_DRANERO_Navigation_Plan
                 dolly(aView, -pointX, -pointY)
 
                 'Use this to zoom or do whatever you want to the view
-                aView.Zoom(If(e.Delta > 0, 1.1111111111111112, 0.9))
+                aView.Zoom(If(e.Delta > 0, 1 / 0.9, 0.9))
                 'Return the object to original position, using vector of CURRENT screen coordinates again
                 dolly(aView, pointX, pointY) '<== original MouseEventArgs Args to Dolly. Reason, is because the device has already been set to zoom
 
@@ -128,7 +128,7 @@ Public Class Class_DRANERO_Navigation_Plan
 
     Public Sub panel1_Click(ByRef MYform As Object, ByRef Panel1 As Panel, ByVal e As System.EventArgs)
         ' The panel gets the focus so that it receives the mouse wheel events used for zooming.
-        MYform.ActiveControl = CType(Panel1, Panel)
+        MYform.ActiveControl = Panel1
         Panel1.Focus()
     End Sub
 

@@ -102,11 +102,11 @@ Public Class Class_DRANERO_Teigha
                                             Centre_bloc(0) = newBR.GeometricExtents.MinPoint.X + (newBR.GeometricExtents.MaxPoint.X - newBR.GeometricExtents.MinPoint.X) / 2
                                             Centre_bloc(1) = newBR.GeometricExtents.MinPoint.Y + (newBR.GeometricExtents.MaxPoint.Y - newBR.GeometricExtents.MinPoint.Y) / 2
                                             Centre_bloc(2) = 0
-                                            Dim array2 As Double() = New Double(2) {}
-                                            array2(0) = newBR.Position.X - (Centre_bloc(0) - newBR.Position.X)
-                                            array2(1) = newBR.Position.Y - (Centre_bloc(1) - newBR.Position.Y)
-                                            array2(2) = 0
-                                            Dim destPt As Point3d = New Point3d(array2(0), array2(1), 0)
+                                            Dim Position_bloc As Double() = New Double(2) {}
+                                            Position_bloc(0) = newBR.Position.X - (Centre_bloc(0) - newBR.Position.X)
+                                            Position_bloc(1) = newBR.Position.Y - (Centre_bloc(1) - newBR.Position.Y)
+                                            Position_bloc(2) = 0
+                                            Dim destPt As Point3d = New Point3d(Position_bloc(0), Position_bloc(1), 0)
                                             newBR.Position = destPt
                                         End Using
                                     End If
@@ -296,9 +296,7 @@ Public Class Class_DRANERO_Teigha
             '***** On liste les layouts ******
             If MYToolStripcombobox IsNot Nothing Then
                 Liste_Layout_dans_ToolStripcombobox(MyCombobox, db)
-                Dim layoutName As LayoutManager
-                layoutName = LayoutManager.Current
-                MyCombobox.Text = layoutName.CurrentLayout
+                MyCombobox.Text = LayoutManager.Current.CurrentLayout
             End If
 
             ' Only the combo text is set here. Model is forced whatever layout the drawing was
@@ -332,9 +330,7 @@ Public Class Class_DRANERO_Teigha
             '***** On liste les layouts ******
             If MYToolStripcombobox IsNot Nothing Then
                 Liste_Layout_dans_ToolStripcombobox(MyCombobox, db)
-                Dim layoutName As LayoutManager
-                layoutName = LayoutManager.Current
-                MyCombobox.Text = layoutName.CurrentLayout
+                MyCombobox.Text = LayoutManager.Current.CurrentLayout
             End If
 
             If Bool_Active_Espace_modele = True Then
@@ -1049,9 +1045,9 @@ Public Class Class_DRANERO_Teigha
     Public Sub Effacer_All_presentation(ByRef db As Database)
         Dim Lm_courant As LayoutManager = LayoutManager.Current
         Lm_courant.CreateLayout("DRANERO BRASANIX")
-        Dim layoutname As DBDictionary = DirectCast(db.LayoutDictionaryId.GetObject(OpenMode.ForRead), DBDictionary)
-        Using layoutname
-            For Each ent As DBDictionaryEntry In layoutname.Cast(Of DBDictionaryEntry).ToList()
+        Dim lay_Dic As DBDictionary = DirectCast(db.LayoutDictionaryId.GetObject(OpenMode.ForRead), DBDictionary)
+        Using lay_Dic
+            For Each ent As DBDictionaryEntry In lay_Dic.Cast(Of DBDictionaryEntry).ToList()
                 Form_DRANERO_BrasaNix.Progress_Bar_UP()
                 If Not ent.Key.ToUpper = "MODEL" Then
                     If Not ent.Key.ToUpper = "DRANERO BRASANIX" Then
@@ -1168,13 +1164,7 @@ Public Class Class_DRANERO_Teigha
         Dim aRefs As AttributeCollection = bRef.AttributeCollection
         If aRefs.Count > 0 Then
             Using bdRef As BlockTableRecord = tm.GetObject(bRef.BlockTableRecord, OpenMode.ForWrite, False, True)
-                For Each oId As Object In aRefs
-                    Dim aId As ObjectId
-                    If oId Is Nothing Then
-                        aId = New ObjectId
-                    Else
-                        aId = CType(oId, ObjectId)
-                    End If
+                For Each aId As ObjectId In aRefs
                     Using aRef As AttributeReference = tm.GetObject(aId, OpenMode.ForWrite, False, True)
                         Dim match As Boolean = False
                         For Each oId2 In bdRef
@@ -1234,8 +1224,8 @@ Public Class Class_DRANERO_Teigha
     Private Function get_layout_extents(db As Database, pView As Teigha.GraphicsSystem.View, ByRef bbox As BoundBlock3d) As Boolean
         Using bt As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
             Dim objId As ObjectId = bt(BlockTableRecord.PaperSpace)
-            Using ms As BlockTableRecord = objId.GetObject(OpenMode.ForRead)
-                objId = ms.LayoutId
+            Using paperspace As BlockTableRecord = objId.GetObject(OpenMode.ForRead)
+                objId = paperspace.LayoutId
                 Using Layout_courant As Layout = objId.GetObject(OpenMode.ForRead)
                     Dim bBox3d As New Extents3d()
                     If Layout_courant.GetViewports().Count > 0 Then

@@ -42,19 +42,19 @@ Public Class Class_PDF
             Dim pEnt As Teigha.DatabaseServices.DBDictionaryEntry
 
             Dim index As Integer
-            Dim modspaceId As Teigha.DatabaseServices.ObjectId
+            Dim layoutId As Teigha.DatabaseServices.ObjectId
             Dim lay As Teigha.DatabaseServices.Layout
 
 
             For Each pEnt In pDict
 
                 index = myDataGridView.Rows.Add
-                modspaceId = pEnt.Value
+                layoutId = pEnt.Value
 
                 ' Each layout is read in its own transaction, opened for read only.
                 Using pTransMgr As Teigha.DatabaseServices.TransactionManager = db.TransactionManager
                     Using pTrans As Teigha.DatabaseServices.Transaction = pTransMgr.StartTransaction
-                        Using pObj As Teigha.DatabaseServices.DBObject = pTrans.GetObject(modspaceId, Teigha.DatabaseServices.OpenMode.ForRead, False, True)
+                        Using pObj As Teigha.DatabaseServices.DBObject = pTrans.GetObject(layoutId, Teigha.DatabaseServices.OpenMode.ForRead, False, True)
                             lay = pObj
 
                             myDataGridView("Column_TabOrder", index).Value = lay.TabOrder
@@ -238,7 +238,6 @@ Public Class Class_PDF
                                 PDFExportParams.UseHLR = True
                                 PDFExportParams.FlateCompression = True
                                 PDFExportParams.ASCIIHEXEncodeStream = False
-                                PDFExportParams.hatchDPI = UInt32.Parse(PDFExportParams.hatchDPI.ToString())
 
                                 Dim bPdfVersion16 As Boolean = False
 
@@ -252,7 +251,7 @@ Public Class Class_PDF
 
                                 Dim pPlSetVdr As Teigha.DatabaseServices.PlotSettingsValidator = Teigha.DatabaseServices.PlotSettingsValidator.Current
                                 Dim lstPlSts As System.Collections.Specialized.StringCollection = pPlSetVdr.GetPlotStyleSheetList()
-                                Dim nIdx As Integer = If(False, lstPlSts.IndexOf(String.Format("monochrome.ctb")), -1)
+                                Dim nIdx As Integer = If(False, lstPlSts.IndexOf("monochrome.ctb"), -1)
 
 
                                 '###############################################################
@@ -291,8 +290,8 @@ Public Class Class_PDF
                                 ' pdf params
                                 Dim nLayoutsCount As Integer = System.Math.Max(1, Layouts_str.Count)
                                 Dim pageParams As New Teigha.GraphicsSystem.PageParamsCollection()
-                                Dim pageWidth As Double = Double.Parse(Pdf_width)
-                                Dim pageHeight As Double = Double.Parse(Pdf_height)
+                                Dim pageWidth As Double = Pdf_width
+                                Dim pageHeight As Double = Pdf_height
                                 For i As Integer = 0 To nLayoutsCount - 1
 
                                     Dim PageParams1 As New Teigha.GraphicsSystem.PageParams()

@@ -90,8 +90,7 @@ Friend Class RectFram
     Public Sub setValue(ByVal pt As Point3d)
         m_pts(2) = pt
         If (Not [mod] Is Nothing) Then
-            Dim d As Drawable = Nothing
-            [mod].OnModified(Me, d)
+            [mod].OnModified(Me, Nothing)
         End If
     End Sub
 
