@@ -96,7 +96,6 @@ Public Class Class_Attributs
                                 ' from BlockReference report their own name and are skipped.
                                 If Str_class_name = "BlockReference" Then
                                     Using bref As BlockReference = Dbobj
-                                        Dim True_name As Boolean = True
                                         Dim Str_Name_Dynamique As String = ""
                                         ' A dynamic placement can refer to an anonymous
                                         ' definition, so the name compared comes from
@@ -118,7 +117,7 @@ Public Class Class_Attributs
                                             Dim N = DataGridView_Blocs.Rows.Add
                                             DataGridView_Blocs.Item("NOM_BLOC", N).Value = Str_Name_Dynamique
                                             DataGridView_Blocs.Item("COULEUR", N).Value = Couleur_en_texte(bref.Color.ColorIndex.ToString)
-                                            DataGridView_Blocs.Item("LAYER", N).Value = bref.Layer.ToString
+                                            DataGridView_Blocs.Item("LAYER", N).Value = bref.Layer
                                             ' This handle text is the key that both modification
                                             ' methods compare with bRef.Handle.ToString.
                                             DataGridView_Blocs.Item("HANDLE", N).Value = objId.Handle.ToString
@@ -251,7 +250,6 @@ Public Class Class_Attributs
                                                         ' realigned to the new insertion point.
                                                         Call Maj_Positions_Attribut_Deplacement(bRef, tr)
                                                     Catch ex As Teigha.Runtime.Exception
-                                                        Dim Excp As Teigha.Runtime.Exception = ex
                                                     End Try
                                                 End If
                                                 ' There is no local Try, so a failure here also

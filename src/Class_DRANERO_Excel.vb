@@ -140,15 +140,15 @@ Public Class Class_DRANERO_Excel
                         ' not by position. Reordered or extra sheet columns still land in the
                         ' right grid column.
                         For Increment_colonne = 6 To MyDatagridview.ColumnCount - 1
-                            Dim Nom_Alarme_Datagridview As String = MyDatagridview.Columns(Increment_colonne).Name
+                            Dim Nom_Colonne_Datagridview As String = MyDatagridview.Columns(Increment_colonne).Name
 
                             For i As Integer = 6 To MyDatagridview.ColumnCount - 1
-                                If oSheet.Cells(1, i + 1).Value = Nom_Alarme_Datagridview Then
+                                If oSheet.Cells(1, i + 1).Value = Nom_Colonne_Datagridview Then
                                     ' Only cells whose value differs are written to the grid. When
                                     ' the value already matches, the header scan for this column
                                     ' stops early.
-                                    If Not (MyDatagridview.Item(Nom_Alarme_Datagridview, Increment_ligne).Value = oSheet.Cells(1 + Increment, i + 1).Value) Then
-                                        MyDatagridview.Item(Nom_Alarme_Datagridview, Increment_ligne).Value = oSheet.Cells(1 + Increment, i + 1).Value
+                                    If Not (MyDatagridview.Item(Nom_Colonne_Datagridview, Increment_ligne).Value = oSheet.Cells(1 + Increment, i + 1).Value) Then
+                                        MyDatagridview.Item(Nom_Colonne_Datagridview, Increment_ligne).Value = oSheet.Cells(1 + Increment, i + 1).Value
                                     Else
                                         Exit For
                                     End If

@@ -1,8 +1,3 @@
-Partial Public Class Form_DRANERO_BrasaNix
-    Inherits System.Windows.Forms.Form
-
-End Class
-
 ''' <summary>
 ''' Class permettant de gérer la lecture/écriture du ficheir INI XML
 ''' </summary>
@@ -47,7 +42,6 @@ Public Class Class_Fichier_Ini
         End Try
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)
-        Dim i As Integer = 0
         'cette boucle va parcourir tous les noeuds 
         For Each node In nodeList
             'Cette boucle va parcourir tous les enfants du noeud trouvé
@@ -76,8 +70,6 @@ Public Class Class_Fichier_Ini
         xmlDoc.Load(Myclass_logiciel.Path_myplsbrasanix_ini)
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)
-        Dim trouver As Boolean = False
-        Dim i As Integer = 0
         'cette boucle va parcourir tous les noeuds
         For Each node In nodeList
             'Cette boucle va parcourir tous les enfants du noeud trouvé
@@ -86,7 +78,6 @@ Public Class Class_Fichier_Ini
                 If item.LocalName = Str_Name_Valeur Then
                     'Alors la valeur est écrite dans le fichier
                     item.InnerText = Str_Valeur
-                    trouver = True
                     ' This leaves only the inner loop, so a matching child is updated in every
                     ' node with this name.
                     Exit For
@@ -109,7 +100,6 @@ Public Class Class_Fichier_Ini
         xmlDoc.Load(Myclass_logiciel.Path_myplsbrasanix_ini)
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)
-        Dim trouver As Boolean = False
         Dim i As Integer = 0
         'on supprime tout les elements correspondant au nom du surnom present dans la liste box
         'cette boucle va parcourir tous les noeuds
@@ -141,7 +131,6 @@ Public Class Class_Fichier_Ini
         xmlDoc.Load(Myclass_logiciel.Path_myplsbrasanix_ini)
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)
-        Dim i As Integer = 0
 
         Dim xmlNode As Xml.XmlElement
         'cette boucle va parcourir tous les noeuds
@@ -170,7 +159,6 @@ Public Class Class_Fichier_Ini
         End Try
         'récupération de la liste des noeud racine
         Dim nodeList As Xml.XmlNodeList = xmlDoc.DocumentElement.GetElementsByTagName(Str_NOEUD)
-        Dim i As Integer = 0
         'cette boucle va parcourir tous les noeuds 
         For Each node In nodeList
             'Cette boucle va parcourir tous les enfants du noeud trouvé
@@ -202,7 +190,7 @@ Public Class Class_Fichier_Ini
                 ' Each cell becomes one element named "ROW" + row index + "-" + column index, for
                 ' example "ROW4-2". The prefix is needed because an XML element name cannot start
                 ' with a digit. The open routine parses this exact pattern back.
-                Dim noeud As Xml.XmlElement = xmlDoc.CreateElement("ROW" & i & "-" & MyDatagridview.Columns(Index:=j).Index)
+                Dim noeud As Xml.XmlElement = xmlDoc.CreateElement("ROW" & i & "-" & j)
                 noeud.InnerText = MyDatagridview.Item(j, i).Value
                 ' Every cell goes under the first matching node only. Any other nodes with the
                 ' same name stay empty.

@@ -51,7 +51,7 @@ Partial Public Class Form_DRANERO_BrasaNix
         DataGridView_Nomenclature.Rows.Clear()
         CheckedListBox_save_layer_ON_OFF.Items.Clear()
         CheckedListBox_Save_Layer_Freez.Items.Clear()
-        bool_use_claque = False
+        bool_use_calque = False
         Bool_modification_du_dwg = False
         panel1.Invalidate()
         If Bool_Fermer_DWG = True Then Exit Sub
@@ -74,7 +74,7 @@ Partial Public Class Form_DRANERO_BrasaNix
         Active_Progress_bar()
         Using classTeigha As New Class_DRANERO_Teigha
             classTeigha.Creation_Bac_DRANERO_File_DWG(OpenFileDialog_DWG.FileName)
-            If bool_use_claque = True Then
+            If bool_use_calque = True Then
                 classTeigha.Maj_etat_layer(db, CheckedListBox_save_layer_ON_OFF, CheckedListBox_Save_Layer_Freez)
             End If
             classTeigha.Save_localisation_view(db, hDevice)

@@ -44,7 +44,7 @@ Partial Public Class Form_DRANERO_BrasaNix
     Dim str_bloc_insertion As String = ""
 
     'image
-    Dim bool_use_claque As Boolean = False
+    Dim bool_use_calque As Boolean = False
     Dim bool_image_crée As Boolean = False
 
     Public Sub New()
@@ -299,9 +299,7 @@ Partial Public Class Form_DRANERO_BrasaNix
             ToolStripMenuItem_importer_seuelement_bloc_visible.Checked = True
         End If
 
-        Dim Erreur_Titre As String = My.Resources.Merci_d_actualiser_votre_nomen
-
-        MsgBox(Erreur_Titre, MsgBoxStyle.Information, "DRANERO-BrasaNix")
+        MsgBox(My.Resources.Merci_d_actualiser_votre_nomen, MsgBoxStyle.Information, "DRANERO-BrasaNix")
     End Sub
 
     ''' <summary>
@@ -345,9 +343,9 @@ Partial Public Class Form_DRANERO_BrasaNix
     Private Sub ToolStripButton_Visibilité_calques_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Visibilité_calques.Click
 
         If Bool_Open_dwg = True Then
-            Dim Form_Select_axe As New Form_Select_Layer
-            Form_Select_axe.Load_DB(db, True)
-            Form_Select_axe.Label_Texte_haut.Text = My.Resources.Cocher_les_calques_à_afficher '"Cocher les calques à afficher"
+            Dim Form_Select_calque As New Form_Select_Layer
+            Form_Select_calque.Load_DB(db, True)
+            Form_Select_calque.Label_Texte_haut.Text = My.Resources.Cocher_les_calques_à_afficher '"Cocher les calques à afficher"
             ' The lists are filled only while one of them is still empty. The states recorded are
             ' therefore those in force before the first change made through this dialog, not the
             ' current ones. Or evaluates both counts, which does no harm here.
@@ -355,8 +353,8 @@ Partial Public Class Form_DRANERO_BrasaNix
                 Liste_les_layer(True)
             End If
             ' Nothing in the drawing changes unless the dialog returns OK.
-            If Form_Select_axe.ShowDialog = Windows.Forms.DialogResult.OK Then
-                bool_use_claque = True
+            If Form_Select_calque.ShowDialog = Windows.Forms.DialogResult.OK Then
+                bool_use_calque = True
                 Active_Progress_bar()
                 Using Trans As Transaction = db.TransactionManager.StartTransaction
                     Using LayerTable As LayerTable = Trans.GetObject(db.LayerTableId, OpenMode.ForWrite)
@@ -365,14 +363,13 @@ Partial Public Class Form_DRANERO_BrasaNix
                                 Dim str_nom_calque_dwg As String = TableRecord.Name
                                 ' Layers are matched by exact, case-sensitive name. A layer that
                                 ' is not in the dialog's list keeps its current state.
-                                For i As Integer = 0 To Form_Select_axe.CheckedListBox1.Items.Count - 1
-                                    Dim nom_calque_form As String = Form_Select_axe.CheckedListBox1.Items.Item(i).ToString
+                                For i As Integer = 0 To Form_Select_calque.CheckedListBox1.Items.Count - 1
+                                    Dim nom_calque_form As String = Form_Select_calque.CheckedListBox1.Items.Item(i).ToString
                                     If str_nom_calque_dwg = nom_calque_form Then
-                                        Dim test = Form_Select_axe.CheckedListBox1.Items.Item(i)
                                         ' One box drives both flags. Checked means on and thawed;
                                         ' unchecked means off and frozen, so unchecking hides the
                                         ' layer both ways.
-                                        If Form_Select_axe.CheckedListBox1.GetItemChecked(i) = True Then
+                                        If Form_Select_calque.CheckedListBox1.GetItemChecked(i) = True Then
                                             TableRecord.IsOff = False
                                             TableRecord.IsFrozen = False
                                             Exit For
@@ -393,7 +390,7 @@ Partial Public Class Form_DRANERO_BrasaNix
                 Arret_Progress_bar()
                 Update_DWG()
             End If
-            Form_Select_axe.Dispose()
+            Form_Select_calque.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -418,9 +415,7 @@ Partial Public Class Form_DRANERO_BrasaNix
 
     Private Sub VersionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VersionToolStripMenuItem.Click
 
-        Dim Erreur_Titre As String = "Version : V" & Str_Version_Logiciel
-
-        MsgBox(Erreur_Titre, MsgBoxStyle.Information, "DRANERO-BrasaNix")
+        MsgBox("Version : V" & Str_Version_Logiciel, MsgBoxStyle.Information, "DRANERO-BrasaNix")
 
     End Sub
 
@@ -434,10 +429,9 @@ Partial Public Class Form_DRANERO_BrasaNix
     ''' </summary>
     Private Sub TextBox_Email_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_Email.TextChanged
         Dim Fichier_Configuration_INI As New Class_Fichier_Ini
-        Dim Mai_INfo_Sociéte As String = TextBox_Email.Text
 
         ' Stored under section "SOCIETE", key "ACCOUNT-EMAIL".
-        Fichier_Configuration_INI.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL", Mai_INfo_Sociéte)
+        Fichier_Configuration_INI.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL", TextBox_Email.Text)
     End Sub
 
     ''' <summary>
@@ -526,9 +520,7 @@ Partial Public Class Form_DRANERO_BrasaNix
             End If
         End If
 
-        Dim Erreur_Titre As String = My.Resources.Merci_d_actualiser_votre_nomen
-
-        MsgBox(Erreur_Titre, MsgBoxStyle.Information, "DRANERO-BrasaNix")
+        MsgBox(My.Resources.Merci_d_actualiser_votre_nomen, MsgBoxStyle.Information, "DRANERO-BrasaNix")
     End Sub
 
     Private Sub DataGridView_Nomenclature_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView_Nomenclature.CellContentClick
