@@ -1,4 +1,4 @@
-''' <summary>Jobs E1-E6: the public calls that no screen starts, on files, grids and drawings the tests write.</summary>
+''' <summary>The public calls that no screen starts, on files, grids and drawings the tests write.</summary>
 Public Class AppelsPublicsTests
 
     Friend Shared Function Grille(ParamArray Colonnes() As String) As DataGridView
@@ -9,9 +9,9 @@ Public Class AppelsPublicsTests
 
     ''' <summary>The live model-space entities of a drawing, read back to check a result.</summary>
     Friend Shared Function Modele(Db As Teigha.DatabaseServices.Database) As List(Of Teigha.DatabaseServices.Entity)
-        Dim Bt As Teigha.DatabaseServices.BlockTable = Db.BlockTableId.GetObject(0)
-        Dim Ms As Teigha.DatabaseServices.BlockTableRecord = Bt(Teigha.DatabaseServices.BlockTableRecord.ModelSpace).GetObject(0)
-        Return Ms.Cast(Of Teigha.DatabaseServices.ObjectId).Select(Function(i) CType(i.GetObject(0), Teigha.DatabaseServices.Entity)).ToList()
+        Dim Bt As Teigha.DatabaseServices.BlockTable = Db.BlockTableId.GetObject(Teigha.DatabaseServices.OpenMode.ForRead)
+        Dim Ms As Teigha.DatabaseServices.BlockTableRecord = Bt(Teigha.DatabaseServices.BlockTableRecord.ModelSpace).GetObject(Teigha.DatabaseServices.OpenMode.ForRead)
+        Return Ms.Cast(Of Teigha.DatabaseServices.ObjectId).Select(Function(i) CType(i.GetObject(Teigha.DatabaseServices.OpenMode.ForRead), Teigha.DatabaseServices.Entity)).ToList()
     End Function
 
     Friend Shared Function Bloc(Db As Teigha.DatabaseServices.Database, H As String) As Teigha.DatabaseServices.BlockReference
@@ -19,7 +19,7 @@ Public Class AppelsPublicsTests
     End Function
 
     Friend Shared Function Attribut(B As Teigha.DatabaseServices.BlockReference, Tag As String) As Teigha.DatabaseServices.AttributeReference
-        Return B.AttributeCollection.Cast(Of Teigha.DatabaseServices.ObjectId).Select(Function(i) CType(i.GetObject(0), Teigha.DatabaseServices.AttributeReference)).First(Function(a) a.Tag = Tag)
+        Return B.AttributeCollection.Cast(Of Teigha.DatabaseServices.ObjectId).Select(Function(i) CType(i.GetObject(Teigha.DatabaseServices.OpenMode.ForRead), Teigha.DatabaseServices.AttributeReference)).First(Function(a) a.Tag = Tag)
     End Function
 
     Private Shared Function Colonne(G As DataGridView, Nom As String) As Object()
@@ -33,7 +33,7 @@ Public Class AppelsPublicsTests
         Ini.Verification_Fichier_INI()
         Dim Doc As New Xml.XmlDocument
         Doc.Load(Chemin)
-        For Each N In {"E1-LISTE", "E1-GRILLE"}
+        For Each N In {"ESSAI-LISTE", "ESSAI-GRILLE"}
             If Doc.DocumentElement(N) Is Nothing Then Doc.DocumentElement.AppendChild(Doc.CreateElement(N))
         Next
         Doc.Save(Chemin)
@@ -48,15 +48,15 @@ Public Class AppelsPublicsTests
                         Ini.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-VILLE", "")
                         Dim Source As New ListBox
                         Source.Items.AddRange({"A", "B"})
-                        Ini.Function_Save_Listbox_Fichier_INI_XML("E1-LISTE", Source)
+                        Ini.Function_Save_Listbox_Fichier_INI_XML("ESSAI-LISTE", Source)
                         Liste.Items.Add("ancien")
-                        Ini.Function_Read_Listbox_Fichier_INI_XML("E1-LISTE", Liste)
+                        Ini.Function_Read_Listbox_Fichier_INI_XML("ESSAI-LISTE", Liste)
                         Dim G = Grille("C0", "C1", "C2")
                         G.Rows.Add(5)
                         G(2, 4).Value = "X" : G(0, 1).Value = "Y"
-                        Ini.Function_Save_DATAGRDIVEIW_Fichier_INI_XML("E1-GRILLE", G)
+                        Ini.Function_Save_DATAGRDIVEIW_Fichier_INI_XML("ESSAI-GRILLE", G)
                         Relue = Grille("C0", "C1", "C2")
-                        Ini.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("E1-GRILLE", Relue)
+                        Ini.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("ESSAI-GRILLE", Relue)
                     End Sub)
         Assert.Equal("Lyon", Lu)
         Assert.Equal("", Absent)
@@ -64,7 +64,7 @@ Public Class AppelsPublicsTests
         Assert.False(Non)
         Assert.Equal({"A", "B"}, Liste.Items.Cast(Of String)())
         Assert.Contains(Ui.Vus, Function(v) v.Contains(NomenclaturesDWG.My.Resources.Resources.Enregistrement_réussi))
-        Assert.Equal("X", Xml.Linq.XDocument.Load(Chemin).Root.Element("E1-GRILLE").Element("ROW4-2").Value)
+        Assert.Equal("X", Xml.Linq.XDocument.Load(Chemin).Root.Element("ESSAI-GRILLE").Element("ROW4-2").Value)
         Assert.Equal(5, Relue.RowCount)
         Assert.Equal("X", Relue(2, 4).Value)
         Assert.Equal("Y", Relue(0, 1).Value)
@@ -130,7 +130,7 @@ Public Class AppelsPublicsTests
     Public Sub Validation_avis_hors_ligne_licence_temporaire_et_fichier_existant()
         Dim V As New Class_Validation, C As New Class_Logiciel_DRANERO_Brasanix
         Dim G As DataGridView = Nothing, L As New ListBox, Existe, Manque As Boolean
-        Dim Texte = "<LICENCE><E4-GRILLE><ROW0-NOM>a</ROW0-NOM><ROW1-MAIL>b</ROW1-MAIL></E4-GRILLE><E4-LISTE><V>x</V><V>y</V></E4-LISTE></LICENCE>"
+        Dim Texte = "<LICENCE><ESSAI-GRILLE><ROW0-NOM>a</ROW0-NOM><ROW1-MAIL>b</ROW1-MAIL></ESSAI-GRILLE><ESSAI-LISTE><V>x</V><V>y</V></ESSAI-LISTE></LICENCE>"
         C.Verification_Dossier_User()
         File.WriteAllText(C.Path_Fichier_Licence_XML, Texte)
         Ui.Vus.Clear()
@@ -139,8 +139,8 @@ Public Class AppelsPublicsTests
                             V.Function_donner_avis("Tres bon outil", "essai@exemple.fr")
                             V.Function_Decode_Fichier_Licence_TEMP()
                             G = Grille("NOM", "MAIL")
-                            V.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("E4-GRILLE", G)
-                            V.Function_Read_Listbox_Fichier_XML("E4-LISTE", L)
+                            V.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("ESSAI-GRILLE", G)
+                            V.Function_Read_Listbox_Fichier_XML("ESSAI-LISTE", L)
                             Existe = V.Function_Bool_File_Existe(C.Path_Temp_Licence_XML)
                             Manque = V.Function_Bool_File_Existe(C.Path_Temp_Licence_XML & ".absent")
                         End Sub)
@@ -212,7 +212,7 @@ Public Class AppelsPublicsTests
         Dim P = Classeur(), Relu As DataGridView = Nothing
         Dim Cols = {"Column_Reperer", "Column_Section", "Column_Type", "Column_Armoire", "Column_Description", "Column_X", "Column_Y", "Column_Handel"}
         Ui.Vus.Clear()
-        Ui.Saisir("Carnet E3")
+        Ui.Saisir("Carnet essai")
         Ui.Cliquer("OK")
         Ui.Executer(Sub()
                         Dim G = Grille(Cols)
@@ -228,7 +228,7 @@ Public Class AppelsPublicsTests
                         End Using
                     End Sub)
         Dim F = Feuille(P)
-        Assert.Equal({"Carnet E3", "C1", "2A", "C2", "3B"}, {F.Cell(7, 1).GetString(), F.Cell(11, 1).GetString(), F.Cell(11, 8).GetString(), F.Cell(12, 1).GetString(), F.Cell(12, 8).GetString()})
+        Assert.Equal({"Carnet essai", "C1", "2A", "C2", "3B"}, {F.Cell(7, 1).GetString(), F.Cell(11, 1).GetString(), F.Cell(11, 8).GetString(), F.Cell(12, 1).GetString(), F.Cell(12, 8).GetString()})
         Assert.Equal(Drawing.Color.Red.ToArgb(), F.Cell(11, 1).Style.Fill.BackgroundColor.Color.ToArgb())
         Assert.NotEqual(Drawing.Color.Red.ToArgb(), F.Cell(12, 1).Style.Fill.BackgroundColor.Color.ToArgb())
         Assert.Contains(Ui.Vus, Function(v) v.Contains(NomenclaturesDWG.My.Resources.Resources.Importation_effectuée))
@@ -241,8 +241,8 @@ Public Class AppelsPublicsTests
     Public Sub Excel_schema_cables_ouverture_et_fermeture()
         Dim P = Classeur(), Ini As New Class_Fichier_Ini, Manquant As Exception = Nothing
         Ini.Verification_Fichier_INI()
-        Ini.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM", "Societe E3")
-        Ui.Saisir("Schema E3")
+        Ini.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM", "Societe essai")
+        Ui.Saisir("Schema essai")
         Ui.Executer(Sub()
                         Dim G = Grille("NOM_DEPART", "DESCRIPTION", "TYPE_CABLE", "CABLE", "LONGUEUR", "REPERE", "REPERE_RACCORDEMENT")
                         G.Rows.Add("GRIS", "gris")
@@ -262,7 +262,7 @@ Public Class AppelsPublicsTests
                     End Sub)
         Ini.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM", "")
         Dim F = Feuille(P)
-        Assert.Equal({"Societe E3", "Schema E3", "D1", "012", "X1", "", "Depart 2", ""}, {F.Cell(2, 6).GetString(), F.Cell(7, 1).GetString(), F.Cell(11, 1).GetString(), F.Cell(11, 5).GetString(), F.Cell(11, 7).GetString(), F.Cell(12, 1).GetString(), F.Cell(12, 2).GetString(), F.Cell(13, 2).GetString()})
+        Assert.Equal({"Societe essai", "Schema essai", "D1", "012", "X1", "", "Depart 2", ""}, {F.Cell(2, 6).GetString(), F.Cell(7, 1).GetString(), F.Cell(11, 1).GetString(), F.Cell(11, 5).GetString(), F.Cell(11, 7).GetString(), F.Cell(12, 1).GetString(), F.Cell(12, 2).GetString(), F.Cell(13, 2).GetString()})
         Assert.Equal({"ferme", "libere"}, {F.Cell(1, 1).GetString(), F.Cell(1, 2).GetString()})
         Assert.NotNull(Manquant)
     End Sub

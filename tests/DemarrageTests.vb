@@ -1,4 +1,4 @@
-''' <summary>Jobs A1-A7: the start, the licence window and its three checks; FileInUse through Save_AS_DB.</summary>
+''' <summary>The start, the licence window and its three checks; FileInUse through Save_AS_DB.</summary>
 Public Class DemarrageTests
 
     Private ReadOnly Logiciel As Class_Logiciel_DRANERO_Brasanix
@@ -43,7 +43,7 @@ Public Class DemarrageTests
         File.WriteAllText(Logiciel.Path_myplsbrasanix_ini, "<DRANERO-BRASANIX><SOCIETE>")
         Dim Vue As Type = Nothing
         Dim e As New ApplicationServices.StartupEventArgs(New ObjectModel.ReadOnlyCollection(Of String)(New List(Of String)))
-        Ui.Saisir("a1@exemple.fr")
+        Ui.Saisir("demarrage@exemple.fr")
         Ui.Repondre(Sub(f)
                         Vue = f.GetType()
                         f.Close()
@@ -54,7 +54,7 @@ Public Class DemarrageTests
                     End Sub)
         Assert.True(e.Cancel)
         Assert.Equal(GetType(Form_Connexion), Vue)
-        Assert.Equal("a1@exemple.fr", Email())
+        Assert.Equal("demarrage@exemple.fr", Email())
         Assert.DoesNotContain("SANS REPONSE", Ui.Vus)
     End Sub
 
@@ -81,7 +81,7 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub Cle_logiciel_affichee_non_modifiable()
-        Parametres("a3@exemple.fr")
+        Parametres("cle@exemple.fr")
         Dim Cle As String = Nothing, Actif As Boolean = True
         Sur(Sub(f)
                 Cle = f.TextBox_Key.Text
@@ -96,7 +96,7 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub Connexion_hors_ligne_refusee()
-        Parametres("a4@exemple.fr")
+        Parametres("hors-ligne@exemple.fr")
         Dim Ouverte As Boolean = True
         Sur(Sub(f)
                 f.Button_Connexion.PerformClick()
@@ -110,7 +110,7 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub Licence_locale_importee_invalide_refusee()
-        Parametres("a5@exemple.fr")
+        Parametres("licence-locale@exemple.fr")
         File.Delete(Logiciel.Path_myplsbrasanix_LICENCE)
         Dim Faux As String = Path.Combine(Ui.Dossier, "fausse.lic")
         File.WriteAllLines(Faux, {"invalide", "invalide", "invalide"})
@@ -133,7 +133,7 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub Cle_USB_absente_refusee()
-        Parametres("a6@exemple.fr")
+        Parametres("usb@exemple.fr")
         Sur(Sub(f) f.Button_Licence_USB.PerformClick())
         Ui.Cliquer("OK")
         Assert.NotEqual(DialogResult.OK, Montrer())
@@ -143,7 +143,7 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub Copier_cle_et_changer_langue()
-        Parametres("a7@exemple.fr")
+        Parametres("langue@exemple.fr")
         Dim Cle As String = Nothing, Copie As String = Nothing, Titre As String = Nothing
         Sur(Sub(f)
                 Cle = f.TextBox_Key.Text

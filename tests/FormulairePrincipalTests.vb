@@ -1,7 +1,7 @@
-''' <summary>Jobs B1-B10 and D1-D5: the main form (default instance), its drawing, its help and licence tab.</summary>
+''' <summary>The main form (default instance), its drawing, its help and licence tab.</summary>
 Public Class FormulairePrincipalTests
 
-    ''' <summary>The settings file exists before the form's Load reads it, as the start (A1) makes sure; Ui first, as it sets XDG_CONFIG_HOME.</summary>
+    ''' <summary>The settings file exists before the form's Load reads it, as the start makes sure; Ui first, as it sets XDG_CONFIG_HOME.</summary>
     Public Sub New()
         Ui.Vus.Clear()
         Call New Class_Fichier_Ini().Verification_Fichier_INI()
@@ -76,7 +76,7 @@ Public Class FormulairePrincipalTests
     <Fact>
     Public Sub Ouverture_legendes_services_email_et_cle()
         Dim Ini As New Class_Fichier_Ini
-        Ini.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL", "b1@exemple.fr")
+        Ini.Function_Save_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL", "ouverture@exemple.fr")
         Fermer()
         Ui.Executer(Sub()
                         Dim Res As New ComponentModel.ComponentResourceManager(GetType(Form_DRANERO_BrasaNix))
@@ -85,7 +85,7 @@ Public Class FormulairePrincipalTests
                                      {Forme.Text, Forme.OuvrirToolStripMenuItem.Text, Forme.TabPage_Aide_Licence.Text, Forme.Label_Clé_logiciel.Text})
                         Assert.False(String.IsNullOrEmpty(Forme.OuvrirToolStripMenuItem.Text))
                         Assert.NotNull(Services(Forme))
-                        Assert.Equal("b1@exemple.fr", Forme.TextBox_Email.Text)
+                        Assert.Equal("ouverture@exemple.fr", Forme.TextBox_Email.Text)
                         Assert.Equal(New Class_Validation().Function_Str_Numero_Logiciel, Forme.TextBox_Key.Text)
                         Assert.False(Forme.Timer_USB.Enabled)
                     End Sub)
@@ -315,12 +315,12 @@ Public Class FormulairePrincipalTests
     <Fact>
     Public Sub Copier_la_cle_et_enregistrer_l_email()
         Ui.Executer(Sub()
-                        F().TextBox_Email.Text = "d3@exemple.fr"
+                        F().TextBox_Email.Text = "copie@exemple.fr"
                         Clipboard.Clear()
                         F().Button_copier.PerformClick()
                         Assert.Equal(F().TextBox_Key.Text, Clipboard.GetText())
                     End Sub)
-        Assert.Equal("d3@exemple.fr", New Class_Fichier_Ini().Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL"))
+        Assert.Equal("copie@exemple.fr", New Class_Fichier_Ini().Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "ACCOUNT-EMAIL"))
     End Sub
 
     <Fact>

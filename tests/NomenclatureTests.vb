@@ -1,4 +1,4 @@
-''' <summary>Jobs C1-C5 and B11: the parts list, its Excel export and import, block view and images, hatch removal.</summary>
+''' <summary>The parts list, its Excel export and import, block view and images, hatch removal.</summary>
 Public Class NomenclatureTests
 
     ''' <summary>Opens a fresh copy of the drawing with both options off.</summary>

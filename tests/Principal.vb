@@ -1,5 +1,5 @@
 ''' <summary>
-''' The main form's default instance, reached behind the licence as DESIGN.md says: created directly,
+''' The main form's default instance, reached behind the licence: created directly,
 ''' never through Form_Connexion. Use it only inside Ui.Executer.
 ''' </summary>
 Public Module Principal
